@@ -37,7 +37,7 @@ service imap-login {
   }
 }
 CONF
-mkdir -p "$D/mail/sched"; chown -R nobody:nogroup "$D/mail"
+mkdir -p "$D/mail/sched/.Work/cur" "$D/mail/sched/.Work/new" "$D/mail/sched/.Work/tmp"; chown -R nobody:nogroup "$D/mail"
 dovecot -c "$D/dovecot.conf" </dev/null >/dev/null 2>&1
 for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/10143) 2>/dev/null && exit 0; sleep 0.2; done
 echo "dovecot did not start" >&2; cat "$D/dovecot.log" >&2; exit 1

@@ -224,10 +224,9 @@ Public Class SchedLibClient
         ByVal pAppSettingsScheduler As AppSettingsScheduler)
 
         ' vorbereiten
-        m_UserName = """" & pUserName & """"
-        ' IMAP LOGIN takes quoted strings, so the quotes are added here and callers pass the bare
-        ' user name and password.
-        m_Password = """" & pPassword & """"
+        ' LoginCommand quotes user name and password, so they are kept bare here.
+        m_UserName = pUserName
+        m_Password = pPassword
         m_MailboxName = pMailboxName
         m_MailboxFolder = pMailboxFolder
         m_MailboxEmailEXISTS = CStr(pMailboxEmailEXISTS)

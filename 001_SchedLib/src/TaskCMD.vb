@@ -9,19 +9,20 @@ Public Class TaskCMD
         If Not xName.EndsWith(".exe") Then xName = xName & ".exe"
         Dim xList As New List(Of Process)
         For Each xProcess As Process In Process.GetProcesses()
-            Dim xProgram As String = xProcess.ProcessName
+            ' A process that ends while it is looked at is passed over.
             Try
+                Dim xProgram As String = xProcess.ProcessName
                 Dim xArgs() As String = IO.File.ReadAllText("/proc/" & xProcess.Id & "/cmdline").Split(ChrW(0))
                 If IO.Path.GetFileName(xArgs(0)).StartsWith("mono") Then
                     For Each xArg As String In xArgs.Skip(1)
                         If Not xArg.StartsWith("-") Then xProgram = xArg : Exit For
                     Next
                 End If
+                xProgram = IO.Path.GetFileName(xProgram).ToLower
+                If Not xProgram.EndsWith(".exe") Then xProgram = xProgram & ".exe"
+                If xProgram = xName Then xList.Add(xProcess)
             Catch ex As Exception
             End Try
-            xProgram = IO.Path.GetFileName(xProgram).ToLower
-            If Not xProgram.EndsWith(".exe") Then xProgram = xProgram & ".exe"
-            If xProgram = xName Then xList.Add(xProcess)
         Next
         Return xList
     End Function

@@ -8,6 +8,7 @@
 #include <stdio.h>
 #include <string.h>
 #include <sys/socket.h>
+#include <time.h>
 #include <unistd.h>
 #include <openssl/ssl.h>
 #include <openssl/err.h>
@@ -57,7 +58,15 @@ static int tcp_connect(const char *host, int port, char *err)
 static int wait_readable(int fd, int seconds)
 {
     struct pollfd p = { fd, POLLIN, 0 };
-    int rc = poll(&p, 1, seconds * 1000);
+    struct timespec now, end;
+    int rc;
+
+    clock_gettime(CLOCK_MONOTONIC, &end);
+    end.tv_sec += seconds;
+    do {   /* the runtime's signals interrupt poll: wait on for the rest of the time */
+        clock_gettime(CLOCK_MONOTONIC, &now);
+        rc = poll(&p, 1, (int)((end.tv_sec - now.tv_sec) * 1000 + (end.tv_nsec - now.tv_nsec) / 1000000));
+    } while (rc < 0 && errno == EINTR);
     return rc < 0 ? -1 : rc;
 }
 
@@ -68,7 +77,11 @@ int PLAINsocket(const char *host, int port, char *err)
 
 int PLAINsend(int sock, const char *buf, int *err)
 {
-    ssize_t n = send(sock, buf, strlen(buf), MSG_NOSIGNAL);
+    ssize_t n;
+
+    do
+        n = send(sock, buf, strlen(buf), MSG_NOSIGNAL);
+    while (n < 0 && errno == EINTR);
     *err = n < 0 ? errno : 0;
     return (int)n;
 }
@@ -85,7 +98,9 @@ int PLAINrecv(int sock, char *buf, int seconds, int *err)
             *err = errno;
         return rc;
     }
-    n = recv(sock, buf, ERRLEN - 1, 0);
+    do
+        n = recv(sock, buf, ERRLEN - 1, 0);
+    while (n < 0 && errno == EINTR);
     if (n <= 0) {
         *err = n < 0 ? errno : ECONNRESET;
         return -1;

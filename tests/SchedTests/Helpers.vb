@@ -1,0 +1,108 @@
+Imports System.Threading
+
+''' <summary>
+''' Dismisses the message boxes with a title, as a user would: it finds the visible window under
+''' Xvfb and presses Return on it (xdotool).
+''' </summary>
+Public Class BoxDismisser
+    Implements IDisposable
+
+    Private m_Title As String
+    Private m_Key As String
+    Private m_Stop As Boolean
+    Private m_Thread As Thread
+    Public Dismissed As Integer
+
+    Public Sub New(ByVal pTitle As String, Optional ByVal pKey As String = "Return")
+        m_Title = pTitle
+        m_Key = pKey
+        m_Thread = New Thread(AddressOf Run) With {.IsBackground = True}
+        m_Thread.Start()
+    End Sub
+
+    Private Shared Function Xdotool(ByVal pArgs As String, Optional ByRef pExitCode As Integer = 0) As String
+        Dim xInfo As New ProcessStartInfo("xdotool", pArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Using xProcess As Process = Process.Start(xInfo)
+            Dim xOut As String = xProcess.StandardOutput.ReadToEnd()
+            xProcess.WaitForExit()
+            pExitCode = xProcess.ExitCode
+            Return xOut
+        End Using
+    End Function
+
+    Private Sub Run()
+        While Not m_Stop
+            For Each xWindow As String In Xdotool("search --onlyvisible --name """ & m_Title & """").Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+                Dim xExitCode As Integer
+                Thread.Sleep(300)
+                Xdotool("windowfocus " & xWindow & " key " & m_Key, xExitCode)
+                If xExitCode = 0 Then Interlocked.Increment(Dismissed)
+                Thread.Sleep(700)
+            Next
+            Thread.Sleep(200)
+        End While
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_Stop = True
+        m_Thread.Join()
+    End Sub
+End Class
+
+''' <summary>
+''' Collects what the code traces while a test runs.
+''' </summary>
+Public Class TraceCapture
+    Implements IDisposable
+
+    Private m_Writer As New IO.StringWriter
+    Private m_Synchronized As IO.TextWriter = IO.TextWriter.Synchronized(m_Writer)
+    Private m_Listener As TextWriterTraceListener
+
+    Public Sub New()
+        m_Listener = New TextWriterTraceListener(m_Synchronized)
+        Trace.Listeners.Add(m_Listener)
+        Trace.AutoFlush = True
+    End Sub
+
+    Public Overrides Function ToString() As String
+        SyncLock m_Synchronized
+            Return m_Writer.ToString
+        End SyncLock
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Trace.Listeners.Remove(m_Listener)
+    End Sub
+End Class
+
+Public Module Fixtures
+
+    Public Const DovecotMail As String = "/tmp/sched-dovecot/mail/sched"
+
+    ''' <summary>
+    ''' Delivers a mail into a folder of the dovecot user (Maildir), as a mail server would.
+    ''' </summary>
+    Public Sub DeliverMail(ByVal pFolder As String)
+        Dim xDir As String = If(pFolder = "INBOX", DovecotMail, IO.Path.Combine(DovecotMail, "." & pFolder))
+        Dim xFile As String = IO.Path.Combine(xDir, "tmp", Guid.NewGuid.ToString("N"))
+        IO.File.WriteAllText(xFile, "From: test@localhost" & vbCrLf & "Subject: new" & vbCrLf & vbCrLf & "hello" & vbCrLf)
+        IO.File.Move(xFile, IO.Path.Combine(xDir, "new", IO.Path.GetFileName(xFile)))
+    End Sub
+
+    ''' <summary>
+    ''' A profile with no scan and no action set; tests switch on what they need.
+    ''' </summary>
+    Public Function NewProfile(ByVal pName As String) As AppSettingsScheduler
+        Return New AppSettingsScheduler With {.SchedulerServiceName = pName, .SchedulerServiceActive = True,
+            .ScanNetworkConnection = -1, .ExecutePollMailboxList = ""}
+    End Function
+
+    ''' <summary>
+    ''' A time plan entry for every day from midnight until pSeconds from now.
+    ''' </summary>
+    Public Function PlanUntil(ByVal pSeconds As Integer) As String
+        Return "00:00:00|" & Now.AddSeconds(pSeconds).ToString("HH:mm:ss") & "|X|X|X|X|X|X|X|;"
+    End Function
+
+End Module
