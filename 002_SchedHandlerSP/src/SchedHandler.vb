@@ -889,6 +889,13 @@ closeerror:
                 xcnt = TaskCMD.SearchTask(Win32.ServicePrg)
                 If xcnt > 0 Then
                     AddLog("Service *" & Win32.ServicePrg & "* seems to be running: " & xcnt.ToString & " times.")
+                    ' The running service reports on its status port.
+                    m_ClientThread = New ClientThread(CInt(nudPort.Text))
+                    If Not m_ClientThread.m_ConnectionProblem Then
+                        m_ClientThread.Thread = New System.Threading.Thread(AddressOf m_ClientThread.WorkThread)
+                        m_ClientThread.Thread.IsBackground = True
+                        m_ClientThread.Thread.Start()
+                    End If
                 Else
                     AddLog("Service *" & Win32.ServicePrg & "* is not running.")
                 End If
@@ -912,7 +919,7 @@ closeerror:
         xsettings.TraceFileLocationBasic = m_TraceFileLocationBasic
         xsettings.Save()
     End Sub
-    Private Sub nudPort_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub nudPort_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nudPort.TextChanged
         Dim xsettings As New AppSettingsCollection
         xsettings.StatusPortBasic = CInt(nudPort.Text)
         xsettings.Save()
@@ -969,7 +976,7 @@ closeerror:
 
 #Region "Button Logger maximized/minimized"
 
-    Private Sub btnLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLog.Click
         SchedLoggerSize()
 
     End Sub

@@ -89,7 +89,7 @@ Partial Public Class SettingsScheduler
     ''' so the changes do not chain. Unchecking the current box leaves all three empty. The GPRS,
     ''' WLAN and Bluetooth handlers below follow the same rule.
     ''' </summary>
-    Private Sub rdExecuteSwitchRadioOn_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdExecuteSwitchRadioOn_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchRadioOn.CheckedChanged
         If rdExecuteSwitchRadioOn.Checked Then
             rdExecuteSwitchRadioOff.Checked = False
             rdExecuteSwitchRadioToggle.Checked = False
@@ -97,7 +97,7 @@ Partial Public Class SettingsScheduler
 
     End Sub
 
-    Private Sub rdExecuteSwitchRadioOff_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdExecuteSwitchRadioOff_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchRadioOff.CheckedChanged
         If rdExecuteSwitchRadioOff.Checked Then
             rdExecuteSwitchRadioOn.Checked = False
             rdExecuteSwitchRadioToggle.Checked = False
@@ -105,7 +105,7 @@ Partial Public Class SettingsScheduler
 
     End Sub
 
-    Private Sub rdExecuteSwitchRadioToggle_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdExecuteSwitchRadioToggle_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchRadioToggle.CheckedChanged
         If rdExecuteSwitchRadioToggle.Checked Then
             rdExecuteSwitchRadioOn.Checked = False
             rdExecuteSwitchRadioOff.Checked = False
@@ -114,7 +114,7 @@ Partial Public Class SettingsScheduler
 
     End Sub
 
-    Private Sub rdExecuteSwitchGPRSOn_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdExecuteSwitchGPRSOn_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchGPRSOn.CheckedChanged
         If rdExecuteSwitchGPRSOn.Checked Then
             rdExecuteSwitchGPRSOff.Checked = False
             rdExecuteSwitchGPRSToggle.Checked = False
@@ -122,7 +122,7 @@ Partial Public Class SettingsScheduler
 
     End Sub
 
-    Private Sub rdExecuteSwitchGPRSOff_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdExecuteSwitchGPRSOff_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchGPRSOff.CheckedChanged
         If rdExecuteSwitchGPRSOff.Checked Then
             rdExecuteSwitchGPRSOn.Checked = False
             rdExecuteSwitchGPRSToggle.Checked = False
@@ -130,7 +130,7 @@ Partial Public Class SettingsScheduler
 
     End Sub
 
-    Private Sub rdExecuteSwitchGPRSToggle_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdExecuteSwitchGPRSToggle_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchGPRSToggle.CheckedChanged
         If rdExecuteSwitchGPRSToggle.Checked Then
             rdExecuteSwitchGPRSOn.Checked = False
             rdExecuteSwitchGPRSOff.Checked = False
@@ -138,7 +138,7 @@ Partial Public Class SettingsScheduler
 
     End Sub
 
-    Private Sub rdExecuteSwitchWlanOn_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdExecuteSwitchWlanOn_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchWlanOn.CheckedChanged
         If rdExecuteSwitchWlanOn.Checked Then
             rdExecuteSwitchWlanOff.Checked = False
             rdExecuteSwitchWlanToggle.Checked = False
@@ -146,7 +146,7 @@ Partial Public Class SettingsScheduler
 
     End Sub
 
-    Private Sub rdExecuteSwitchWlanOff_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdExecuteSwitchWlanOff_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchWlanOff.CheckedChanged
         If rdExecuteSwitchWlanOff.Checked Then
             rdExecuteSwitchWlanOn.Checked = False
             rdExecuteSwitchWlanToggle.Checked = False
@@ -154,7 +154,7 @@ Partial Public Class SettingsScheduler
 
     End Sub
 
-    Private Sub rdExecuteSwitchWlanToggle_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdExecuteSwitchWlanToggle_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchWlanToggle.CheckedChanged
         If rdExecuteSwitchWlanToggle.Checked Then
             rdExecuteSwitchWlanOn.Checked = False
             rdExecuteSwitchWlanOff.Checked = False
@@ -162,7 +162,7 @@ Partial Public Class SettingsScheduler
 
     End Sub
 
-    Private Sub rdExecuteSwitchBluetoothOn_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdExecuteSwitchBluetoothOn_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchBluetoothOn.CheckedChanged
         If rdExecuteSwitchBluetoothOn.Checked Then
             rdExecuteSwitchBluetoothOff.Checked = False
             rdExecuteSwitchBluetoothToggle.Checked = False
@@ -170,7 +170,7 @@ Partial Public Class SettingsScheduler
 
     End Sub
 
-    Private Sub rdExecuteSwitchBluetoothOff_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdExecuteSwitchBluetoothOff_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchBluetoothOff.CheckedChanged
         If rdExecuteSwitchBluetoothOff.Checked Then
             rdExecuteSwitchBluetoothOn.Checked = False
             rdExecuteSwitchBluetoothToggle.Checked = False
@@ -178,7 +178,7 @@ Partial Public Class SettingsScheduler
 
     End Sub
 
-    Private Sub rdExecuteSwitchBluetoothToogle_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rdExecuteSwitchBluetoothToogle_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchBluetoothToggle.CheckedChanged
         If rdExecuteSwitchBluetoothToggle.Checked Then
             rdExecuteSwitchBluetoothOn.Checked = False
             rdExecuteSwitchBluetoothOff.Checked = False

@@ -360,14 +360,15 @@ Module Module1
 
                                 Dim InpChkConn As Integer
                                 ' Alternative mode tries every available connection in turn.
-                                ' InpChkConn is 1-based for the log and passed as InpChkConn - 1
-                                ' to the native call and the list. With connmax = 3, indices 0, 1
-                                ' and 2 are tried. An empty list tries nothing.
+                                ' InpChkConn is 1-based, as the stored connection, for the log and
+                                ' the native call, and InpChkConn - 1 indexes the list. With
+                                ' connmax = 3, connections 1, 2 and 3 are tried. An empty list
+                                ' tries nothing.
                                 If (_Super) Then
                                     InpChkConn = 1
                                     While InpChkConn < connmax + 1
 
-                                        Dim _cres As Integer = NativeFuncs.ensureconnected(_lOutLen, URL, True, _Strict, InpChkConn - 1)
+                                        Dim _cres As Integer = NativeFuncs.ensureconnected(_lOutLen, URL, True, _Strict, InpChkConn)
                                         If _cres = -1 Then
                                             Trace.WriteLine("ScanNetworkConnection: Multi/" & _
                                                 connstrict & _
@@ -847,7 +848,7 @@ Module Module1
 
 
                 Trace.WriteLine("ProvideClient: DSDS Sending new client PID.")
-
+                SendString("PID@S@" & Process.GetCurrentProcess.Id)
 
                 Trace.WriteLine("ProvideClient: DSDS New client PID sent.")
             End SyncLock

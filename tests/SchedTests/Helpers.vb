@@ -106,3 +106,55 @@ Public Module Fixtures
     End Function
 
 End Module
+
+''' <summary>
+''' Runs a form on a thread of its own, as the program's message loop runs it, so that a test can
+''' click its menu and answer the dialogs it opens.
+''' </summary>
+Public Module UI
+
+    Public Function StartForm(Of T As Form)(ByVal pMake As Func(Of T)) As T
+        Dim xForm As T = Nothing
+        Dim xShown As New ManualResetEvent(False)
+        Dim xThread As New Thread(Sub()
+                                      xForm = pMake()
+                                      AddHandler xForm.Shown, Sub() xShown.Set()
+                                      Application.Run(xForm)
+                                  End Sub)
+        xThread.IsBackground = True
+        xThread.Start()
+        Assert.True(xShown.WaitOne(30000))
+        Return xForm
+    End Function
+
+    Public Sub OnUI(ByVal pControl As Control, ByVal pAction As Action)
+        pControl.Invoke(pAction)
+    End Sub
+
+    ''' <summary>
+    ''' Clicks a menu item whose handler opens a modal dialog, answers the dialog while it is open,
+    ''' and waits until the handler has finished.
+    ''' </summary>
+    Public Sub ClickAndAnswer(Of T As Form)(ByVal pOwner As Form, ByVal pItem As MenuItem, ByVal pAnswer As Action(Of T))
+        Dim xDone As IAsyncResult = pOwner.BeginInvoke(New Action(AddressOf pItem.PerformClick))
+        Dim xDialog As T = Nothing
+        Dim xEnd As DateTime = Now.AddSeconds(30)
+        While xDialog Is Nothing And Now < xEnd
+            Thread.Sleep(200)
+            pOwner.Invoke(New Action(Sub() xDialog = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)))
+        End While
+        Assert.NotNull(xDialog)
+        xDialog.Invoke(New Action(Sub() pAnswer(xDialog)))
+        Assert.True(xDone.AsyncWaitHandle.WaitOne(30000))
+        pOwner.EndInvoke(xDone)
+    End Sub
+
+    Public Function Items(ByVal pCombo As ComboBox) As String()
+        Return pCombo.Items.Cast(Of Object).Select(Function(i) i.ToString).ToArray
+    End Function
+
+    Public Sub CloseForm(ByVal pForm As Form)
+        If Not pForm.IsDisposed Then OnUI(pForm, Sub() pForm.Close())
+    End Sub
+
+End Module
