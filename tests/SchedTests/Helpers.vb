@@ -20,24 +20,26 @@ Public Class BoxDismisser
         m_Thread.Start()
     End Sub
 
-    Private Shared Function Xdotool(ByVal pArgs As String, Optional ByRef pExitCode As Integer = 0) As String
+    Private Shared Function Xdotool(ByVal pArgs As String) As String
         Dim xInfo As New ProcessStartInfo("xdotool", pArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
         Using xProcess As Process = Process.Start(xInfo)
             Dim xOut As String = xProcess.StandardOutput.ReadToEnd()
             xProcess.WaitForExit()
-            pExitCode = xProcess.ExitCode
             Return xOut
         End Using
     End Function
 
+    Private Function Search() As String()
+        Return Xdotool("search --onlyvisible --name """ & m_Title & """").Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
     Private Sub Run()
         While Not m_Stop
-            For Each xWindow As String In Xdotool("search --onlyvisible --name """ & m_Title & """").Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
-                Dim xExitCode As Integer
+            For Each xWindow As String In Search()
                 Thread.Sleep(300)
-                Xdotool("windowfocus " & xWindow & " key " & m_Key, xExitCode)
-                If xExitCode = 0 Then Interlocked.Increment(Dismissed)
+                Xdotool("windowfocus " & xWindow & " key " & m_Key)
                 Thread.Sleep(700)
+                If Not Search.Contains(xWindow) Then Interlocked.Increment(Dismissed)
             Next
             Thread.Sleep(200)
         End While
@@ -147,6 +149,8 @@ Public Module UI
         xDialog.Invoke(New Action(Sub() pAnswer(xDialog)))
         Assert.True(xDone.AsyncWaitHandle.WaitOne(30000))
         pOwner.EndInvoke(xDone)
+        ' The program leaves its dialogs to the finalizer, which can't free a window off its thread.
+        pOwner.Invoke(New Action(AddressOf xDialog.Dispose))
     End Sub
 
     Public Function Items(ByVal pCombo As ComboBox) As String()

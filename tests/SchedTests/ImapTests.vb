@@ -75,7 +75,7 @@ Public Class ImapTests
     <Fact>
     Public Sub CapabilityWithoutIdleStopsTheSession()
         Dim xCapabilities As New CapabilitiesCommand(New SchedLibClient("localhost", 1, False, 1, 1))
-        Using xBox As New BoxDismisser("")
+        Using xBox As New BoxDismisser("^SchedLib$")
             xCapabilities.ProcessUntagged("* CAPABILITY IMAP4rev1 AUTH=PLAIN", "Home", 0, False, 0, NewProfile("NoIdle"))
         End Using
         Assert.Throws(Of Exception)(Function() xCapabilities.ProcessOK("OK Capability completed.", "INBOX"))
