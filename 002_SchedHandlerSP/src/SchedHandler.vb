@@ -868,6 +868,10 @@ closeerror:
 
         ' -1 means no port is stored, and the designer's default text stays.
         If xsettings.StatusPortBasic <> -1 Then nudPort.Text = CStr(xsettings.StatusPortBasic)
+        ' Attached only now, so the designer's port doesn't overwrite the stored one; the port
+        ' shown is stored, for the service to listen on.
+        AddHandler nudPort.TextChanged, AddressOf nudPort_ValueChanged
+        nudPort_ValueChanged(nudPort, e)
 
         If m_AutoStartCheckConfig Then
             InitStartDone = True
@@ -919,7 +923,7 @@ closeerror:
         xsettings.TraceFileLocationBasic = m_TraceFileLocationBasic
         xsettings.Save()
     End Sub
-    Private Sub nudPort_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nudPort.TextChanged
+    Private Sub nudPort_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim xsettings As New AppSettingsCollection
         xsettings.StatusPortBasic = CInt(nudPort.Text)
         xsettings.Save()
@@ -1073,6 +1077,8 @@ closeerror:
             Catch ex As Exception
 
             End Try
+            ' The aborted loop never clears mRunning itself, so switching on again starts a new one.
+            mRunning = False
             Try
                 mTh = Nothing
             Catch ex As Exception

@@ -45,6 +45,17 @@ Public Class BoxDismisser
         End While
     End Sub
 
+    ''' <summary>
+    ''' Waits until pCount boxes have been dismissed.
+    ''' </summary>
+    Public Function WaitDismissed(ByVal pCount As Integer) As Integer
+        Dim xEnd As DateTime = Now.AddSeconds(5)
+        While Dismissed < pCount And Now < xEnd
+            Thread.Sleep(100)
+        End While
+        Return Dismissed
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         m_Stop = True
         m_Thread.Join()
@@ -146,7 +157,13 @@ Public Module UI
             pOwner.Invoke(New Action(Sub() xDialog = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)))
         End While
         Assert.NotNull(xDialog)
-        xDialog.Invoke(New Action(Sub() pAnswer(xDialog)))
+        xDialog.Invoke(New Action(Sub()
+                                      Try
+                                          pAnswer(xDialog)
+                                      Finally
+                                          If xDialog.Visible Then xDialog.Close()
+                                      End Try
+                                  End Sub))
         Assert.True(xDone.AsyncWaitHandle.WaitOne(30000))
         pOwner.EndInvoke(xDone)
         ' The program leaves its dialogs to the finalizer, which can't free a window off its thread.

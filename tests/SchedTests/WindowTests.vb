@@ -161,7 +161,7 @@ Public Class WindowTests
                         d.chkSchedulerServiceActive.CheckState = CheckState.Unchecked
                         d.miSchedulerSettingsOK.PerformClick()
                     End Sub)
-                Assert.Equal(xWarnings + 1, xBox.Dismissed)
+                Assert.Equal(xWarnings + 1, xBox.WaitDismissed(xWarnings + 1))
                 Assert.Equal({"Night", "Empty(Sched-Dis)"}, Items(xWindow.lstSchedPlans))
 
                 OnUI(xWindow, Sub()
@@ -171,6 +171,142 @@ Public Class WindowTests
                 Assert.Equal({"Empty(Sched-Dis)"}, Items(xWindow.lstSchedPlans))
                 Assert.Equal({"Empty"}, New AppSettingsCollection().SettingsScheduler.Keys.ToArray)
             End Using
+        Finally
+            CloseForm(xWindow)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TimePlanEditor()
+        ClearSettings()
+        Dim xWindow As SchedHandler = StartForm(Function() New SchedHandler)
+        Try
+            Using xBox As New BoxDismisser("^(TimePlan Adding|SchedHandler - Timeplan)$")
+                ClickAndAnswer(Of SettingsScheduler)(xWindow, xWindow.miSchedulerProfileNew,
+                    Sub(d)
+                        d.chkTimePlanActive.CheckState = CheckState.Checked
+                        d.btnNew.PerformClick()
+                        Assert.True(d.paTimePlan.Visible)
+                        ' Refused: the end before the start, then no day checked.
+                        d.dtTimeplanTimeStart.Value = #1/1/2000 9:00:00 AM#
+                        d.dtTimeplanTimeEnd.Value = #1/1/2000 8:00:00 AM#
+                        d.chkTimeplanDayMo.Checked = True
+                        d.btpbTimePlanAdd.PerformClick()
+                        Assert.Empty(Items(d.lstTimePlanCheck))
+                        d.dtTimeplanTimeEnd.Value = #1/1/2000 5:00:00 PM#
+                        d.chkTimeplanDayMo.Checked = False
+                        d.btpbTimePlanAdd.PerformClick()
+                        Assert.Empty(Items(d.lstTimePlanCheck))
+                        d.chkTimeplanDayMo.Checked = True
+                        d.chkTimeplanDaySo.Checked = True
+                        d.btpbTimePlanAdd.PerformClick()
+                        ' A new entry goes before the selected one.
+                        d.lstTimePlanCheck.SelectedIndex = 0
+                        d.btnNew.PerformClick()
+                        d.dtTimeplanTimeStart.Value = #1/1/2000 6:00:00 AM#
+                        d.dtTimeplanTimeEnd.Value = #1/1/2000 7:00:00 AM#
+                        d.chkTimeplanDayTu.Checked = True
+                        d.btpbTimePlanAdd.PerformClick()
+                        Assert.Equal({"06:00:00|07:00:00|0|X|0|0|0|0|0|", "09:00:00|17:00:00|X|0|0|0|0|0|X|"}, Items(d.lstTimePlanCheck))
+                        ' Edit takes the entry out into the editor.
+                        d.lstTimePlanCheck.SelectedIndex = 1
+                        d.btnEdit.PerformClick()
+                        Assert.Equal({"06:00:00|07:00:00|0|X|0|0|0|0|0|"}, Items(d.lstTimePlanCheck))
+                        Assert.Equal(New Object() {#9:00:00 AM#.TimeOfDay, #5:00:00 PM#.TimeOfDay, True, False, True},
+                                     New Object() {d.dtTimeplanTimeStart.Value.TimeOfDay, d.dtTimeplanTimeEnd.Value.TimeOfDay, d.chkTimeplanDayMo.Checked, d.chkTimeplanDayTu.Checked, d.chkTimeplanDaySo.Checked})
+                        d.lstTimePlanCheck.SelectedIndex = 0
+                        d.btnDelete.PerformClick()
+                        Assert.Empty(Items(d.lstTimePlanCheck))
+                        d.miSchedulerSettingsCancel.PerformClick()
+                    End Sub)
+                Assert.Equal(2, xBox.WaitDismissed(2))
+            End Using
+        Finally
+            CloseForm(xWindow)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ServiceStartStatusStop()
+        ClearSettings()
+        Dim xTrace As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "service-trace.txt")
+        Dim xWindow As SchedHandler = StartForm(Function() New SchedHandler)
+        Try
+            Using xBox As New BoxDismisser("^SchedHandler-Service$")
+                OnUI(xWindow, Sub() xWindow.tbLogToFileName.Text = xTrace)
+                OnUI(xWindow, Sub() xWindow.miServiceStart.PerformClick())
+                Thread.Sleep(3000)
+                Assert.Equal(1, TaskCMD.SearchTask(Win32.ServicePrg))
+                Assert.Contains("Starting Scheduler Service", IO.File.ReadAllText(xTrace))
+                ClickAndAnswerBox(xWindow, xWindow.miServiceStatus, xBox)
+                Assert.Contains(xWindow.m_Log, Function(l) l.EndsWith("seems to be running: 1 times."))
+                ' Start again asks before it kills the running copy.
+                ClickAndAnswerBox(xWindow, xWindow.miServiceStart, xBox)
+                Thread.Sleep(3000)
+                Assert.Equal(1, TaskCMD.SearchTask(Win32.ServicePrg))
+                OnUI(xWindow, Sub() xWindow.miServiceStop.PerformClick())
+                Assert.Contains(xWindow.m_Log, Function(l) l.EndsWith("is now stopped."))
+                Assert.Equal(0, TaskCMD.SearchTask(Win32.ServicePrg))
+                ClickAndAnswerBox(xWindow, xWindow.miServiceStatus, xBox)
+                Assert.Contains(xWindow.m_Log, Function(l) l.EndsWith("is not running."))
+            End Using
+        Finally
+            TaskCMD.KillTask(Win32.ServicePrg)
+            CloseForm(xWindow)
+        End Try
+    End Sub
+
+    Private Shared Sub ClickAndAnswerBox(ByVal pWindow As Form, ByVal pItem As MenuItem, ByVal pBox As BoxDismisser)
+        Dim xBefore As Integer = pBox.Dismissed
+        OnUI(pWindow, Sub() pItem.PerformClick())
+        Assert.Equal(xBefore + 1, pBox.WaitDismissed(xBefore + 1))
+    End Sub
+
+    <Fact>
+    Public Sub AutostartLogScreenTracePortAndExit()
+        ClearSettings()
+        Dim xShortcut As String = NativeFuncs.GetFileNameFromStartup(Win32.ServiceName & ".lnk", "", False)
+        Dim xWindow As SchedHandler = StartForm(Function() New SchedHandler)
+        Try
+            OnUI(xWindow, Sub() xWindow.miServiceAutostart.PerformClick())
+            Dim xTarget As String = """" & IO.Path.Combine(NativeFuncs.GetApplicationDirectory, Win32.ServicePrg) & """"
+            Assert.Equal(xTarget.Length & "#" & xTarget, IO.File.ReadAllText(xShortcut))
+            Assert.True(xWindow.miServiceAutostart.Checked)
+            OnUI(xWindow, Sub() xWindow.miServiceAutostart.PerformClick())
+            Assert.False(IO.File.Exists(xShortcut))
+
+            ' Log maximized by the menu, back by a click on the label.
+            OnUI(xWindow, Sub() xWindow.miLogscreenSize.PerformClick())
+            Assert.Equal("Log Screen (max.)", xWindow.btnLog.Text)
+            Dim xLabel As Drawing.Point
+            OnUI(xWindow, Sub() xLabel = xWindow.btnLog.PointToScreen(New Drawing.Point(5, 5)))
+            Process.Start("xdotool", "mousemove " & xLabel.X & " " & xLabel.Y & " click 1").WaitForExit()
+            Thread.Sleep(1000)
+            Assert.Equal("Log Screen (min.)", xWindow.btnLog.Text)
+
+            ' AutoUpdate, on as the window opens, fills the log box in the background; the menu
+            ' switches it off and on, and it is stored.
+            OnUI(xWindow, Sub() xWindow.miLogScreenUpdate.PerformClick())
+            Assert.False(New AppSettingsCollection().AutoLogUpdate)
+            Dim xShown As String = xWindow.tbLog.Text
+            Assert.Contains("Logscreen minimized", xShown)
+            OnUI(xWindow, Sub() xWindow.miLogScreenUpdate.PerformClick())
+            Assert.True(New AppSettingsCollection().AutoLogUpdate)
+            Thread.Sleep(3000)
+            Assert.NotEqual(xShown, xWindow.tbLog.Text)
+            Assert.Contains("Automatically updating enabled.", xWindow.tbLog.Text)
+
+            OnUI(xWindow, Sub()
+                              xWindow.tbLogToFileName.Text = "/tmp/sched-trace.txt"
+                              xWindow.nudPort.Text = "4713"
+                          End Sub)
+            Assert.Equal(4713, New AppSettingsCollection().StatusPortBasic)
+            OnUI(xWindow, Sub() xWindow.miExit.PerformClick())
+            Assert.True(xWindow.IsDisposed)
+            Assert.Equal("/tmp/sched-trace.txt", New AppSettingsCollection().TraceFileLocationBasic)
+
+            xWindow = StartForm(Function() New SchedHandler)
+            Assert.Equal({"/tmp/sched-trace.txt", "4713"}, {xWindow.tbLogToFileName.Text, xWindow.nudPort.Text})
         Finally
             CloseForm(xWindow)
         End Try
