@@ -312,4 +312,27 @@ Public Class WindowTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub WindowHearsTheRunningServicesPid()
+        ClearSettings()
+        Dim xSettings As New AppSettingsCollection
+        xSettings.TraceFileLocationBasic = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "status-trace.txt")
+        xSettings.StatusPortBasic = 4714
+        xSettings.Save()
+        Dim xService As Process = Process.Start("mono", IO.Path.Combine(NativeFuncs.GetApplicationDirectory, Win32.ServicePrg))
+        Dim xWindow As SchedHandler = Nothing
+        Try
+            Thread.Sleep(3000)
+            xWindow = StartForm(Function() New SchedHandler)
+            Dim xEnd As DateTime = Now.AddSeconds(10)
+            While Not xWindow.m_Log.ToArray.Any(Function(l) l.EndsWith("PID changed to " & xService.Id)) And Now < xEnd
+                Thread.Sleep(200)
+            End While
+            Assert.Contains(xWindow.m_Log, Function(l) l.EndsWith("PID changed to " & xService.Id))
+        Finally
+            xService.Kill()
+            If xWindow IsNot Nothing Then CloseForm(xWindow)
+        End Try
+    End Sub
+
 End Class

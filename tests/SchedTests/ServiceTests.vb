@@ -1,0 +1,114 @@
+Public Class ServiceTests
+
+    Private Shared Function Plan(ByVal pList As String, ByVal pScanTime As DateTime, ByRef pToNext As Long, ByRef pHowLong As Long, Optional ByVal pActive As Boolean = True) As Boolean
+        Dim xProfile As AppSettingsScheduler = NewProfile("Plan")
+        xProfile.TimePlanActive = pActive
+        xProfile.TimePlanList = pList
+        pToNext = 0
+        pHowLong = 0
+        Return SchedLibClient.TimeCheckingValid(True, xProfile, pScanTime, pToNext, pHowLong)
+    End Function
+
+    <Fact>
+    Public Sub TimePlanRules()
+        Dim xToNext, xHowLong As Long
+        Dim xMonday As New DateTime(2026, 12, 14, 9, 15, 0)
+        Const MondayMorning As String = "08:00:00|17:30:00|X|0|0|0|0|0|0|;"
+
+        ' An inactive or empty plan is always valid, with no limits.
+        Assert.True(Plan(MondayMorning, xMonday.AddDays(1), xToNext, xHowLong, False))
+        Assert.Equal({-1L, -1L}, {xToNext, xHowLong})
+        Assert.True(Plan("", xMonday, xToNext, xHowLong))
+        Assert.Equal({-1L, -1L}, {xToNext, xHowLong})
+
+        ' Inside a window: the seconds left in it.
+        Assert.True(Plan(MondayMorning, xMonday, xToNext, xHowLong))
+        Assert.Equal(29700L, xHowLong)
+
+        ' Outside: the seconds to the next window, later the same week or the next.
+        Assert.False(Plan(MondayMorning, xMonday.AddHours(9), xToNext, xHowLong))
+        Assert.Equal(6 * 86400L + 13 * 3600L + 45 * 60L, xToNext)
+        Assert.False(Plan(MondayMorning & "10:00:00|11:00:00|0|X|0|0|0|0|0|;", xMonday.AddHours(9), xToNext, xHowLong))
+        Assert.Equal(15 * 3600L + 45 * 60L, xToNext)
+        Assert.False(Plan(MondayMorning, xMonday.AddDays(6), xToNext, xHowLong))
+
+        ' Entries without ten fields are passed over.
+        Assert.False(Plan("08:00:00|17:30:00|X|;", xMonday, xToNext, xHowLong))
+    End Sub
+
+    <Fact>
+    Public Sub NetworkScanRoundSetsTheFlagsForTheImapWorkers()
+        Dim xServer As New Net.HttpListener
+        xServer.Prefixes.Add("http://127.0.0.1:18080/")
+        xServer.Start()
+        Dim xAnswering As New Thread(Sub()
+                                         Try
+                                             While True
+                                                 Dim xContext As Net.HttpListenerContext = xServer.GetContext()
+                                                 xContext.Response.StatusCode = 200
+                                                 xContext.Response.Close()
+                                             End While
+                                         Catch ex As Exception
+                                         End Try
+                                     End Sub)
+        xAnswering.IsBackground = True
+        xAnswering.Start()
+        Dim xUp As Integer = ConnectionsEnumerator.GetAvailableConnections.IndexOf(
+            Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces.First(Function(i) i.OperationalStatus = Net.NetworkInformation.OperationalStatus.Up And
+                i.NetworkInterfaceType <> Net.NetworkInformation.NetworkInterfaceType.Loopback).Name) + 1
+        Try
+            For Each xCase As Object() In {New Object() {"127.0.0.1:18080", True}, New Object() {"127.0.0.1:18081", False}}
+                Dim xSettings As New AppSettingsCollection
+                xSettings.SettingsScheduler.Clear()
+                Dim xProfile As AppSettingsScheduler = NewProfile("Net")
+                xProfile.ScanNetworkConnectionActive = True
+                xProfile.ScanNetworkConnectionServer = xCase(0)
+                xProfile.ScanNetworkConnectionStrict = True
+                xProfile.ScanNetworkConnectionAlternative = True
+                xSettings.SettingsScheduler.Add("Net", xProfile)
+                SchedLibClient.NETWORKCONNECTIONUP = Not xCase(1)
+                SchedLibClient.NETWORKCONNECTIONUP_CHECKED = False
+                Using xTrace As New TraceCapture, xBox As New BoxDismisser("Please donate !!")
+                    ' One round, then the dated box ends the worker.
+                    Dim xWorker As New ThreadManager(xSettings, "Net", "Net", True)
+                    Dim xThread As New Thread(AddressOf xWorker.WorkerThreadScanNetworkConnection)
+                    xThread.Start()
+                    Assert.True(xThread.Join(30000))
+                    Assert.Equal(1, xBox.WaitDismissed(1))
+                    Assert.Equal(xCase(1), SchedLibClient.NETWORKCONNECTIONUP)
+                    Assert.True(SchedLibClient.NETWORKCONNECTIONUP_CHECKED)
+                    ' Each connection is tried by its own number: the one that is up is never refused.
+                    Dim xRefused As String() = xTrace.ToString.Split({vbLf}, StringSplitOptions.None).Where(Function(l) l.Contains("Can't use this kind of connection")).ToArray
+                    Assert.DoesNotContain(xRefused, Function(l) l.Contains(":Connection#" & xUp & "/"))
+                End Using
+            Next
+        Finally
+            xServer.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WheelTimeWorkerEndsAtTheDonateBoxOrWithoutAction()
+        Dim xMarker As String = IO.Path.GetTempFileName()
+        For Each xWithAction As Boolean In {True, False}
+            Dim xSettings As New AppSettingsCollection
+            xSettings.SettingsScheduler.Clear()
+            Dim xProfile As AppSettingsScheduler = NewProfile("Wheel")
+            xProfile.ScanWheelTimeActive = True
+            xProfile.ScanWheelTime = 1
+            xProfile.ExecuteCmdActive = xWithAction
+            xProfile.ExecuteCmd = "/usr/bin/touch"
+            xSettings.SettingsScheduler.Add("Wheel", xProfile)
+            Using xTrace As New TraceCapture, xBox As New BoxDismisser("Please donate !!")
+                Dim xWorker As New ThreadManager(xSettings, "Wheel", "Wheel", True)
+                Dim xThread As New Thread(AddressOf xWorker.WorkerThreadWheelTime)
+                xThread.Start()
+                Assert.True(xThread.Join(20000))
+                Assert.Equal(If(xWithAction, 1, 0), xBox.WaitDismissed(If(xWithAction, 1, 0)))
+                Assert.DoesNotContain("ExecuteCommand", xTrace.ToString)
+                Assert.Equal(Not xWithAction, xTrace.ToString.Contains("EXIT THREAD Wheeltime"))
+            End Using
+        Next
+    End Sub
+
+End Class
