@@ -11,8 +11,11 @@ Public Class Win32
     Public Const ServiceName As String = "SchedService"
     Public Const ServicePrg As String = "SchedService.exe"
 
+    ''' <summary>
+    ''' The callers count whole seconds from now, so the wait ends as the second they name begins.
+    ''' </summary>
     Public Shared Sub NotifyWaiting(ByVal pKey As String, ByVal pSeconds As Long)
-        If pSeconds > 0 Then Thread.Sleep(TimeSpan.FromSeconds(pSeconds))
+        If pSeconds > 0 Then Thread.Sleep(TimeSpan.FromSeconds(pSeconds) + TimeSpan.FromMilliseconds(1000 - DateTime.Now.Millisecond))
     End Sub
 
     ''' <summary>

@@ -111,4 +111,27 @@ Public Class ServiceTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub WorkerWaitsForTheTimePlanWindowAndGoesOn()
+        Dim xSettings As New AppSettingsCollection
+        xSettings.SettingsScheduler.Clear()
+        Dim xProfile As AppSettingsScheduler = NewProfile("Later")
+        xProfile.TimePlanActive = True
+        xProfile.TimePlanList = Now.AddSeconds(3).ToString("HH:mm:ss") & "|" & Now.AddMinutes(5).ToString("HH:mm:ss") & "|X|X|X|X|X|X|X|;"
+        xProfile.ScanWheelTimeActive = True
+        xProfile.ScanWheelTime = 1
+        xProfile.ExecuteCmdActive = True
+        xProfile.ExecuteCmd = "/usr/bin/touch"
+        xSettings.SettingsScheduler.Add("Later", xProfile)
+        Using xTrace As New TraceCapture, xBox As New BoxDismisser("Please donate !!")
+            Dim xWorker As New ThreadManager(xSettings, "Later", "Later", True)
+            Dim xThread As New Thread(AddressOf xWorker.WorkerThreadWheelTime)
+            xThread.Start()
+            Assert.True(xThread.Join(20000))
+            Assert.Contains("_ScanWheeltime_WaitTimePlan_Later", xTrace.ToString)
+            Assert.Contains("Round#000002#", xTrace.ToString)
+            Assert.Equal(1, xBox.WaitDismissed(1))
+        End Using
+    End Sub
+
 End Class
