@@ -93,6 +93,14 @@ Public Module Fixtures
 
     Public Const DovecotMail As String = "/tmp/sched-dovecot/mail/sched"
 
+    Public Function WaitFor(ByVal pCondition As Func(Of Boolean), ByVal pSeconds As Integer) As Boolean
+        Dim xEnd As DateTime = Now.AddSeconds(pSeconds)
+        While Not pCondition() And Now < xEnd
+            Thread.Sleep(200)
+        End While
+        Return pCondition()
+    End Function
+
     ''' <summary>
     ''' Delivers a mail into a folder of the dovecot user (Maildir), as a mail server would.
     ''' </summary>

@@ -1,13 +1,5 @@
 Public Class ImapTests
 
-    Private Shared Function WaitFor(ByVal pCondition As Func(Of Boolean), ByVal pSeconds As Integer) As Boolean
-        Dim xEnd As DateTime = Now.AddSeconds(pSeconds)
-        While Not pCondition() And Now < xEnd
-            Thread.Sleep(200)
-        End While
-        Return pCondition()
-    End Function
-
     <Theory>
     <InlineData(10143, False, "INBOX;Work;", "Work")>
     <InlineData(10993, True, "", "INBOX")>

@@ -235,15 +235,14 @@ Public Class WindowTests
             Using xBox As New BoxDismisser("^SchedHandler-Service$")
                 OnUI(xWindow, Sub() xWindow.tbLogToFileName.Text = xTrace)
                 OnUI(xWindow, Sub() xWindow.miServiceStart.PerformClick())
-                Thread.Sleep(3000)
+                Assert.True(WaitFor(Function() IO.File.Exists(xTrace) AndAlso IO.File.ReadAllText(xTrace).Contains("Starting Scheduler Service"), 15))
                 Assert.Equal(1, TaskCMD.SearchTask(Win32.ServicePrg))
-                Assert.Contains("Starting Scheduler Service", IO.File.ReadAllText(xTrace))
                 ClickAndAnswerBox(xWindow, xWindow.miServiceStatus, xBox)
                 Assert.Contains(xWindow.m_Log, Function(l) l.EndsWith("seems to be running: 1 times."))
                 ' Start again asks before it kills the running copy.
                 ClickAndAnswerBox(xWindow, xWindow.miServiceStart, xBox)
-                Thread.Sleep(3000)
-                Assert.Equal(1, TaskCMD.SearchTask(Win32.ServicePrg))
+                Assert.True(WaitFor(Function() TaskCMD.SearchTask(Win32.ServicePrg) = 1, 10))
+                Assert.Contains(xWindow.m_Log, Function(l) l.EndsWith("successfully started."))
                 OnUI(xWindow, Sub() xWindow.miServiceStop.PerformClick())
                 Assert.Contains(xWindow.m_Log, Function(l) l.EndsWith("is now stopped."))
                 Assert.Equal(0, TaskCMD.SearchTask(Win32.ServicePrg))
@@ -322,13 +321,10 @@ Public Class WindowTests
         Dim xService As Process = Process.Start("mono", IO.Path.Combine(NativeFuncs.GetApplicationDirectory, Win32.ServicePrg))
         Dim xWindow As SchedHandler = Nothing
         Try
-            Thread.Sleep(3000)
+            Dim xTrace As String = xSettings.TraceFileLocationBasic
+            Assert.True(WaitFor(Function() IO.File.Exists(xTrace) AndAlso IO.File.ReadAllText(xTrace).Contains("Scanning Listener"), 15))
             xWindow = StartForm(Function() New SchedHandler)
-            Dim xEnd As DateTime = Now.AddSeconds(10)
-            While Not xWindow.m_Log.ToArray.Any(Function(l) l.EndsWith("PID changed to " & xService.Id)) And Now < xEnd
-                Thread.Sleep(200)
-            End While
-            Assert.Contains(xWindow.m_Log, Function(l) l.EndsWith("PID changed to " & xService.Id))
+            Assert.True(WaitFor(Function() xWindow.m_Log.ToArray.Any(Function(l) l.EndsWith("PID changed to " & xService.Id)), 10))
         Finally
             xService.Kill()
             If xWindow IsNot Nothing Then CloseForm(xWindow)
