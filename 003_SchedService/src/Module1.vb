@@ -424,7 +424,7 @@ Module Module1
                                             connstrict & _
                                             ":Connection#" & InpChkConn & _
                                             "/" & connmax & _
-                                            "#(" & l.Item(InpChkConn - 1) & ")" & _
+                                            "#(" & l.ElementAtOrDefault(InpChkConn - 1) & ")" & _
                                             " Mailbox:" & Me.MailboxName & _
                                             ":Can't use this kind of connection.")
                                     Else
@@ -441,7 +441,7 @@ Module Module1
                                                 connstrict & _
                                                 ":Connection#" & InpChkConn & _
                                                 "/" & connmax & _
-                                                "#(" & l.Item(InpChkConn - 1) & ")" & _
+                                                "#(" & l.ElementAtOrDefault(InpChkConn - 1) & ")" & _
                                                 " Mailbox:" & Me.MailboxName & _
                                                 ":Http request error:" & ex.ToString)
 
@@ -454,7 +454,7 @@ Module Module1
                                             connstrict & _
                                             ":Connection#" & InpChkConn & _
                                             "/" & connmax & _
-                                            "#(" & l.Item(InpChkConn - 1) & ")" & _
+                                            "#(" & l.ElementAtOrDefault(InpChkConn - 1) & ")" & _
                                             " Mailbox:" & Me.MailboxName & _
                                             ":Http request successfull, this connection is active working now")
                                 End If

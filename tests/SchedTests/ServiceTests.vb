@@ -57,25 +57,24 @@ Public Class ServiceTests
             Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces.First(Function(i) i.OperationalStatus = Net.NetworkInformation.OperationalStatus.Up And
                 i.NetworkInterfaceType <> Net.NetworkInformation.NetworkInterfaceType.Loopback).Name) + 1
         Try
-            For Each xCase As Object() In {New Object() {"127.0.0.1:18080", True}, New Object() {"127.0.0.1:18081", False}}
+            ' Server, "Try Alternative", and whether it answers.
+            For Each xCase As Object() In {New Object() {"127.0.0.1:18080", True, True}, New Object() {"127.0.0.1:18081", True, False}, New Object() {"127.0.0.1:18081", False, False}}
                 Dim xSettings As New AppSettingsCollection
                 xSettings.SettingsScheduler.Clear()
                 Dim xProfile As AppSettingsScheduler = NewProfile("Net")
                 xProfile.ScanNetworkConnectionActive = True
                 xProfile.ScanNetworkConnectionServer = xCase(0)
                 xProfile.ScanNetworkConnectionStrict = True
-                xProfile.ScanNetworkConnectionAlternative = True
+                xProfile.ScanNetworkConnectionAlternative = xCase(1)
                 xSettings.SettingsScheduler.Add("Net", xProfile)
-                SchedLibClient.NETWORKCONNECTIONUP = Not xCase(1)
+                SchedLibClient.NETWORKCONNECTIONUP = Not xCase(2)
                 SchedLibClient.NETWORKCONNECTIONUP_CHECKED = False
                 Using xTrace As New TraceCapture, xBox As New BoxDismisser("Please donate !!")
                     ' One round, then the dated box ends the worker.
                     Dim xWorker As New ThreadManager(xSettings, "Net", "Net", True)
-                    Dim xThread As New Thread(AddressOf xWorker.WorkerThreadScanNetworkConnection)
-                    xThread.Start()
-                    Assert.True(xThread.Join(30000))
+                    xWorker.WorkerThreadScanNetworkConnection()
                     Assert.Equal(1, xBox.WaitDismissed(1))
-                    Assert.Equal(xCase(1), SchedLibClient.NETWORKCONNECTIONUP)
+                    Assert.Equal(xCase(2), SchedLibClient.NETWORKCONNECTIONUP)
                     Assert.True(SchedLibClient.NETWORKCONNECTIONUP_CHECKED)
                     ' Each connection is tried by its own number: the one that is up is never refused.
                     Dim xRefused As String() = xTrace.ToString.Split({vbLf}, StringSplitOptions.None).Where(Function(l) l.Contains("Can't use this kind of connection")).ToArray
