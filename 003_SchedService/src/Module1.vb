@@ -914,8 +914,8 @@ Module Module1
 
             Dim intKill As Integer = TaskCMD.KillTask(SchedLib.Win32.ServicePrg)
 
-            ' A nonzero kill result is treated as failure.
-            If intKill > 0 Then
+            ' The box comes up only when no running copy could be killed.
+            If intKill = 0 Then
                 MsgBox("Service *" & SchedLib.Win32.ServicePrg & "* seems to be running." & vbLf & _
                     "Tried to stop service, but can't be killed.", _
                     MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, _

@@ -133,4 +133,38 @@ Public Class ServiceTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SecondStartEndsTheRunningCopyOrSaysItCantBeKilled()
+        Dim xSettings As New AppSettingsCollection
+        xSettings.SettingsScheduler.Clear()
+        xSettings.TraceFileLocationBasic = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "second-start.txt")
+        xSettings.StatusPortBasic = 4715
+        xSettings.Save()
+        Dim xService As String = IO.Path.Combine(NativeFuncs.GetApplicationDirectory, Win32.ServicePrg)
+        ' A copy run by another user can't be killed by the second start. That copy runs as nobody,
+        ' from a folder anybody can read.
+        Dim xCopy As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, "sched-nobody")).FullName
+        For Each xFile As String In IO.Directory.GetFiles(NativeFuncs.GetApplicationDirectory, "*.dll").Concat({xService})
+            IO.File.Copy(xFile, IO.Path.Combine(xCopy, IO.Path.GetFileName(xFile)), True)
+        Next
+        For Each xOtherUser As Boolean In {False, True}
+            IO.File.Delete(xSettings.TraceFileLocationBasic)
+            Dim xFirst As Process = Process.Start("mono", xService)
+            Try
+                Assert.True(WaitFor(Function() IO.File.Exists(xSettings.TraceFileLocationBasic) AndAlso
+                    IO.File.ReadAllText(xSettings.TraceFileLocationBasic).Contains("Scanning Listener"), 15))
+                Using xBox As New BoxDismisser("^SchedService-Starter$")
+                    Dim xSecond As Process = If(xOtherUser,
+                        Process.Start("setpriv", "--reuid=nobody --regid=nogroup --clear-groups mono " & IO.Path.Combine(xCopy, Win32.ServicePrg)),
+                        Process.Start("mono", xService))
+                    Assert.True(xSecond.WaitForExit(20000))
+                    Assert.Equal(Not xOtherUser, xFirst.WaitForExit(If(xOtherUser, 0, 10000)))
+                    Assert.Equal(If(xOtherUser, 1, 0), xBox.WaitDismissed(1))
+                End Using
+            Finally
+                If Not xFirst.HasExited Then xFirst.Kill()
+            End Try
+        Next
+    End Sub
+
 End Class
