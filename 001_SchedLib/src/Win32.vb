@@ -1,5 +1,4 @@
 Imports System.Threading
-Imports System.Net.NetworkInformation
 
 ''' <summary>
 ''' The program's names and the waits the workers block on. A wait ends when its seconds run out,

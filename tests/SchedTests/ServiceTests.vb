@@ -88,7 +88,6 @@ Public Class ServiceTests
 
     <Fact>
     Public Sub WheelTimeWorkerEndsAtTheDonateBoxOrWithoutAction()
-        Dim xMarker As String = IO.Path.GetTempFileName()
         For Each xWithAction As Boolean In {True, False}
             Dim xSettings As New AppSettingsCollection
             xSettings.SettingsScheduler.Clear()
