@@ -556,7 +556,7 @@ Public Class AppSettingsScheduler
         pEle.SetAttribute("ScanApplNotRunning", m_ScanApplNotRunning)
 
         pEle.SetAttribute("ExecutePollMailboxActive", m_ExecutePollMailboxActive.ToString)
-        pEle.SetAttribute("ExecutePollMailboxList", m_ExecutePollMailboxList.ToString)
+        pEle.SetAttribute("ExecutePollMailboxList", m_ExecutePollMailboxList)
 
         pEle.SetAttribute("ExecuteCmdActive", m_ExecuteCmdActive.ToString)
         pEle.SetAttribute("ExecuteCmd", m_ExecuteCmd)

@@ -146,6 +146,8 @@ Public Class SchedLibClient
     Private m_Socket As Integer
     Public Sub SetUpSocket()
 
+        ' The socket of the session before a reconnect is closed first.
+        If m_Socket > 0 Then Disconnect()
         m_Socket = 0
         ' Queued commands are dropped on every reconnect. Login is the first command sent on the
         ' new socket.
@@ -371,6 +373,8 @@ Public Class SchedLibClient
 
             Catch ex2 As TimeoutException
                 ReadingTimeOutEXC = ex2
+                ' Nothing was read, so the next ReadPump gets no data of an earlier round again.
+                ReceivedData = ""
                 T = Now()
                 ' A timeout that comes sooner than the full read period is treated as a broken
                 ' connection, so the socket is rebuilt. For example, with a limit of 600 seconds,

@@ -116,7 +116,7 @@ Public Module Fixtures
     ''' </summary>
     Public Function NewProfile(ByVal pName As String) As AppSettingsScheduler
         Return New AppSettingsScheduler With {.SchedulerServiceName = pName, .SchedulerServiceActive = True,
-            .ScanNetworkConnection = -1, .ExecutePollMailboxList = ""}
+            .ScanNetworkConnection = -1}
     End Function
 
     ''' <summary>

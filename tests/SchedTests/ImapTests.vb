@@ -36,6 +36,8 @@ Public Class ImapTests
             Assert.True(xThread.Join(40000), xTrace.ToString)
             Dim xLog As String = xTrace.ToString
             Assert.Equal(2, IO.File.ReadAllLines(xMarker).Length)
+            ' The new mail's EXISTS line is handled once, not again after each read timeout.
+            Assert.Single(xLog.Split({vbLf}, StringSplitOptions.None), Function(l) l.Contains("*EXISTS* for Mailbox *Home* are now #1"))
             Assert.Contains("Setup socket *" & If(pSSL, "SSL", "PLAIN") & "*", xLog)
             Assert.Contains("Login SUCCESSFULL", xLog)
             Assert.Contains("Sending: DONE", xLog)
@@ -91,10 +93,11 @@ Public Class ImapTests
         xSelect.Process("* OK [UIDNEXT 11] Predicted next UID", "Home", "INBOX", xExists, xDiff, xUidNext, xProfile)
         Assert.Equal(New Object() {1, 11}, New Object() {xRuns, xUidNext})
 
-        ' Fewer mails run the plan only in diff mode, which then ends.
+        ' Fewer mails run the plan only in diff mode, which then ends. UIDNEXT is read from a
+        ' STATUS line too.
         xSelect = New SelectInboxCommand(xClient, "INBOX")
         xSelect.Process("* 4 EXISTS", "Home", "INBOX", xExists, xDiff, xUidNext, xProfile)
-        xSelect.Process("* OK [UIDNEXT 11] Predicted next UID", "Home", "INBOX", xExists, xDiff, xUidNext, xProfile)
+        xSelect.Process("* STATUS INBOX (MESSAGES 4 UIDNEXT 11)", "Home", "INBOX", xExists, xDiff, xUidNext, xProfile)
         Assert.Equal(1, xRuns)
         xDiff = True
         xExists = 5

@@ -7,7 +7,7 @@ Public Class SettingsTests
         xSettings.SettingsMailbox.Clear()
         xSettings.StatusPortBasic = 4712
         Dim xProfile As New AppSettingsScheduler With {.SchedulerServiceName = "Work", .SchedulerServiceActive = True,
-            .TimePlanList = "08:00:00|17:00:00|X|X|X|X|X|0|0|;", .ScanNetworkConnection = -1, .ExecutePollMailboxList = "",
+            .TimePlanList = "08:00:00|17:00:00|X|X|X|X|X|0|0|;", .ScanNetworkConnection = -1,
             .ExecuteCmdActive = True, .ExecuteCmd = "/bin/true"}
         xSettings.SettingsScheduler.Add(xProfile.SchedulerServiceName, xProfile)
         Dim xMailbox As New AppSettingsMailbox With {.MailboxName = "Home", .MailboxFolder = "INBOX;Work;", .MailboxActiveIdle = True,
@@ -23,7 +23,8 @@ Public Class SettingsTests
         Assert.Equal(4712, xLoaded.StatusPortBasic)
         Dim xP As AppSettingsScheduler = xLoaded.SettingsScheduler("Work")
         Assert.True(xP.SchedulerServiceActive And xP.ExecuteCmdActive And Not xP.ScanNetworkConnectionUseSpecific)
-        Assert.Equal("/bin/true", xP.ExecuteCmd)
+        ' A mailbox list never set is stored empty, and the fields after it are stored too.
+        Assert.Equal({"", "/bin/true"}, {xP.ExecutePollMailboxList, xP.ExecuteCmd})
         Assert.Equal(xProfile.TimePlanList, xP.TimePlanList)
         Dim xM As AppSettingsMailbox = xLoaded.SettingsMailbox("Home")
         Assert.Equal(New Object() {"INBOX;Work;", True, "localhost", 993, True, "sched", "p4ssw0rd-plain", 300, 60},
