@@ -290,8 +290,7 @@ Module Module1
 
                 Dim key As String
                 Dim rnd As Integer = 0
-                ' RES is declared outside the loop. A round where the first probe succeeds leaves
-                ' the previous round's value, which is False on the first round.
+                ' RES is set by the first probe of each round.
                 Dim RES As Boolean
 
                 Do
@@ -326,6 +325,7 @@ Module Module1
                             Try
                                 httpResponse = httpRequest.GetResponse()
                                 httpResponse.Close()
+                                RES = True
 
 
                             Catch ex As Exception
@@ -468,7 +468,9 @@ Module Module1
 
                         ' Final test. Both branches first clear the flag, and only a successful
                         ' HTTP request to the server sets it back to True. The DNS result only
-                        ' changes the log text.
+                        ' changes the log text. A new request asks again over the connection now
+                        ' in use.
+                        httpRequest = System.Net.WebRequest.Create(URL)
                         If Not CouldItConnected(_strServerSource) Then
                             SchedLibClient.NETWORKCONNECTIONUP = False
 
@@ -746,7 +748,7 @@ Module Module1
                         If _WaitForTime Then
                             key = SchedLib.Win32.SetupName & "_ScanPowerHeartbeat_" & Scheduler.SchedulerServiceName
                             Trace.WriteLine("PowerHeartbeat Waiting: Activating power heartbeat again in " & Scheduler.ScanPowerHeartbeat & "sec.")
-                            SchedLib.Win32.NotifyPowerHeartbeatWaiting(key, Scheduler.ScanWheelTime, True)
+                            SchedLib.Win32.NotifyPowerHeartbeatWaiting(key, Scheduler.ScanPowerHeartbeat, True)
                         Else
                             key = SchedLib.Win32.SetupName & "_ScanPowerHeartbeat_WaitTimePlan_" & Scheduler.SchedulerServiceName
                             Trace.WriteLine("PowerHeartbeat Waiting: *" & key & "*. Start on: " & DateAdd(DateInterval.Second, _TimeBegin, Now))
@@ -842,6 +844,7 @@ Module Module1
         Public Shared Sub ProvideClient(ByVal pClient As System.Net.Sockets.TcpClient)
             SyncLock m_Lock
                 Trace.WriteLine("ProvideClient: DSDS Client connected to me.")
+                If m_Client IsNot Nothing Then m_Client.Close()
                 m_Client = pClient
                 ' The stream is cleared so the next send opens one on the new client.
                 m_NS = Nothing
@@ -875,8 +878,9 @@ Module Module1
 
                     Catch ex As Exception
                         Trace.WriteLine("GetsDSDS Error writing back to status, there may be no client connected: " & ex.Message)
-                        ' After a write failure both fields are cleared, so later sends are
-                        ' skipped until a new client connects.
+                        ' After a write failure the client is closed and both fields are cleared,
+                        ' so later sends are skipped until a new client connects.
+                        m_Client.Close()
                         m_NS = Nothing
                         m_Client = Nothing
                     End Try

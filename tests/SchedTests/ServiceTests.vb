@@ -41,11 +41,14 @@ Public Class ServiceTests
         Dim xServer As New Net.HttpListener
         xServer.Prefixes.Add("http://127.0.0.1:18080/")
         xServer.Start()
+        Dim xFlakyAnswered As Boolean
         Dim xAnswering As New Thread(Sub()
                                          Try
                                              While True
                                                  Dim xContext As Net.HttpListenerContext = xServer.GetContext()
-                                                 xContext.Response.StatusCode = 200
+                                                 Dim xPath As String = xContext.Request.Url.AbsolutePath
+                                                 xContext.Response.StatusCode = If(xPath = "/flaky" And Not xFlakyAnswered, 503, 200)
+                                                 xFlakyAnswered = xFlakyAnswered Or xPath = "/flaky"
                                                  xContext.Response.Close()
                                              End While
                                          Catch ex As Exception
@@ -57,8 +60,10 @@ Public Class ServiceTests
             Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces.First(Function(i) i.OperationalStatus = Net.NetworkInformation.OperationalStatus.Up And
                 i.NetworkInterfaceType <> Net.NetworkInformation.NetworkInterfaceType.Loopback).Name) + 1
         Try
-            ' Server, "Try Alternative", and whether it answers.
-            For Each xCase As Object() In {New Object() {"127.0.0.1:18080", True, True}, New Object() {"127.0.0.1:18081", True, False}, New Object() {"127.0.0.1:18081", False, False}}
+            ' Server, "Try Alternative", and whether it answers in the end: "/flaky" fails its first
+            ' request only, as a network that comes up while the alternatives are tried.
+            For Each xCase As Object() In {New Object() {"127.0.0.1:18080", True, True}, New Object() {"127.0.0.1:18081", True, False}, New Object() {"127.0.0.1:18081", False, False},
+                                       New Object() {"127.0.0.1:18080/flaky", True, True}}
                 Dim xSettings As New AppSettingsCollection
                 xSettings.SettingsScheduler.Clear()
                 Dim xProfile As AppSettingsScheduler = NewProfile("Net")
