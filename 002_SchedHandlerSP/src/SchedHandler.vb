@@ -65,10 +65,16 @@ Public Class SchedHandler
                             ' Cleared before copying, so an AddLog during the copy sets it again
                             ' and causes another pass.
                             gotnewitem = False
-                            For Each tmp As String In Me.m_Log
-                                TextLen = TextLen + Len(tmp)
-                                mySb.AppendLine(tmp)
-                            Next
+                            ' Counted anew each pass, lines and their breaks, so the caret goes to
+                            ' the end of the text.
+                            TextLen = 0
+                            ' AddLog waits while the queue is copied.
+                            SyncLock m_LockWriter
+                                For Each tmp As String In Me.m_Log
+                                    TextLen = TextLen + Len(tmp) + Len(Environment.NewLine)
+                                    mySb.AppendLine(tmp)
+                                Next
+                            End SyncLock
 
                         Catch ex As Exception
 
@@ -107,7 +113,8 @@ Public Class SchedHandler
 
     Delegate Sub DelgSelectionStart(ByVal Cnt As Integer)
     Private Function SelectionEnd(ByVal Cnt As Integer) As Integer
-        ' Same marshalling as AddText. The caret is placed at the summed entry lengths.
+        ' Same marshalling as AddText. The caret is placed at the summed entry and line break
+        ' lengths, the end of the text.
         If tbLog.InvokeRequired Then
             Dim d As New DelgSelectionStart(AddressOf SelectionEnd)
             Invoke(d, New Object() {Cnt})
@@ -155,7 +162,7 @@ Public Class SchedHandler
 
 #Region "LogWriter"
     ''' <summary>
-    ''' Written by AddLog under m_LockWriter and read by update_tblog.
+    ''' Written by AddLog and read by update_tblog, both under m_LockWriter.
     ''' </summary>
     Public m_Log As New Queue(Of String)
 
@@ -163,7 +170,6 @@ Public Class SchedHandler
 
     Public Sub AddLog(ByVal pLog As String, Optional ByVal doit As Boolean = False)
 
-        gotnewitem = True
         SyncLock m_LockWriter
             Try
 
@@ -190,6 +196,8 @@ Public Class SchedHandler
                 MsgBox(DateTime.Now.ToString("yyyy-MM-dd\/HH:mm:ss ") & vbLf & "Error on writing logging with item:" & pLog & vbLf & "Exception message: " & ex.Message)
             End Try
         End SyncLock
+        ' Set once the entry is queued, so the pass that clears it shows the entry.
+        gotnewitem = True
     End Sub
 
 
@@ -204,8 +212,8 @@ Public Class SchedHandler
     ''' Opens the scheduler profile dialog. It is filled from the stored profile named
     ''' pSchedulerName when one exists, and left empty otherwise. On OK the profile is stored under
     ''' the name from the dialog, replacing the old key, so a rename moves the entry, and everything
-    ''' is saved. On Cancel the returned object has SchedulerServiceName set to Nothing, which
-    ''' callers test to learn that nothing was saved.
+    ''' is saved. On Cancel, or for a name another profile has, the returned object has
+    ''' SchedulerServiceName set to Nothing, which callers test to learn that nothing was saved.
     ''' </summary>
     Function GatherSettingsScheduler(ByVal pSchedulerName As String) As AppSettingsScheduler
         Dim xret As New AppSettingsScheduler
@@ -470,7 +478,14 @@ Public Class SchedHandler
             Catch ex As Exception
 
             End Try
-            xsettings.SettingsScheduler.Add(xret.SchedulerServiceName, xret)
+            ' A name that belongs to another profile is refused, and nothing is saved.
+            Try
+                xsettings.SettingsScheduler.Add(xret.SchedulerServiceName, xret)
+            Catch ex As ArgumentException
+                MsgBox("Scheduler profile *" & xret.SchedulerServiceName & "* exists already. Nothing was saved.", MsgBoxStyle.Information, Win32.SetupName & "-Scheduler")
+                xret.SchedulerServiceName = Nothing
+                Return xret
+            End Try
             xsettings.Save()
         Else
             xret.SchedulerServiceName = Nothing
@@ -484,7 +499,8 @@ Public Class SchedHandler
 
 #Region "Settings-Mailbox.vb"
     ''' <summary>
-    ''' Same flow as GatherSettingsScheduler, for a mailbox. On Cancel, MailboxName is Nothing.
+    ''' Same flow as GatherSettingsScheduler, for a mailbox. On Cancel, or for a name another mailbox
+    ''' has, MailboxName is Nothing.
     ''' </summary>
     Function GatherSettingsMailbox(ByVal pMailboxName As String) As AppSettingsMailbox
         Dim xsettings As New AppSettingsCollection
@@ -544,7 +560,14 @@ Public Class SchedHandler
             Catch ex As Exception
 
             End Try
-            xsettings.SettingsMailbox.Add(xret.MailboxName, xret)
+            ' A name that belongs to another mailbox is refused, and nothing is saved.
+            Try
+                xsettings.SettingsMailbox.Add(xret.MailboxName, xret)
+            Catch ex As ArgumentException
+                MsgBox("Mailbox *" & xret.MailboxName & "* exists already. Nothing was saved.", MsgBoxStyle.Information, Win32.SetupName & "-Mailbox")
+                xret.MailboxName = Nothing
+                Return xret
+            End Try
 
             xsettings.TraceFileLocationBasic = m_TraceFileLocationBasic
 
@@ -861,7 +884,8 @@ closeerror:
 
         chktbLogUpdate.Checked = xsettings.AutoLogUpdate
         miLogScreenUpdate.Checked = xsettings.AutoLogUpdate
-        SchedLogAutoUpdate(miLogScreenUpdate.Checked)
+        ' Switched on only when stored on; stored off, it stays off.
+        If miLogScreenUpdate.Checked Then SchedLogAutoUpdate(True)
         chkTracingBasic.Checked = xsettings.DoTracing
         tbLogToFileName.Text = xsettings.TraceFileLocationBasic
 
@@ -915,6 +939,8 @@ closeerror:
     End Sub
 
     Private Sub chkTracingBasic_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkTracingBasic.CheckStateChanged
+        ' Tracing is on while a trace path is stored, so switching it off empties the path.
+        If Not chkTracingBasic.Checked Then Me.tbLogToFileName.Text = ""
         m_TraceFileLocationBasic = Me.tbLogToFileName.Text
         ' The trace path box is editable only while tracing is checked. The path is saved on every
         ' change.
@@ -1363,8 +1389,8 @@ closeerror:
 
         ''' <summary>
         ''' Reads the status stream in chunks of up to 1024 bytes until Read returns 0, which
-        ''' happens when the other side closes the connection. Bytes are decoded as ASCII. A line
-        ''' split across two reads stays in xBigBuffer until its CRLF arrives, so statements are
+        ''' happens when the other side closes the connection, or fails. Bytes are decoded as ASCII.
+        ''' A line split across two reads stays in xBigBuffer until its CRLF arrives, so statements are
         ''' only handled whole. The events raised here run on the thread that calls this method,
         ''' which is why the form's handlers take m_Lock.
         ''' </summary>
@@ -1392,7 +1418,8 @@ closeerror:
                 Try
                     xReadCount = xStream.Read(xBuffer, 0, xBuffer.Length)
                 Catch ex As Exception
-
+                    ' A broken connection ends the loop as a closed one does.
+                    xReadCount = 0
                 End Try
 
             Loop

@@ -4,6 +4,7 @@ Public Class WindowTests
         Dim xSettings As New AppSettingsCollection
         xSettings.SettingsScheduler.Clear()
         xSettings.SettingsMailbox.Clear()
+        xSettings.AutoLogUpdate = False
         xSettings.Save()
     End Sub
 
@@ -54,6 +55,18 @@ Public Class WindowTests
                 End Sub)
             Assert.Equal({"Office"}, Items(xWindow.lstMailboxes))
             Assert.Equal({"Office"}, New AppSettingsCollection().SettingsMailbox.Keys.ToArray)
+
+            ' A new mailbox under a name in use is refused and stores nothing.
+            Using xBox As New BoxDismisser("^SchedHandler-Mailbox$")
+                ClickAndAnswer(Of SettingsMailbox)(xWindow, xWindow.miImapIdleMailboxNew,
+                    Sub(d)
+                        d.tbBoxName.Text = "Office"
+                        d.miMailboxOK.PerformClick()
+                    End Sub)
+                Assert.Equal(1, xBox.WaitDismissed(1))
+            End Using
+            Assert.Equal({"Office"}, Items(xWindow.lstMailboxes))
+            Assert.Equal("localhost", New AppSettingsCollection().SettingsMailbox("Office").Server)
 
             OnUI(xWindow, Sub()
                               xWindow.lstMailboxes.SelectedIndex = 0
@@ -152,6 +165,19 @@ Public Class WindowTests
                         d.miSchedulerSettingsCancel.PerformClick()
                     End Sub)
                 Assert.Equal({"Night"}, New AppSettingsCollection().SettingsScheduler.Keys.ToArray)
+
+                ' A new profile under a name in use is refused and stores nothing.
+                Using xTaken As New BoxDismisser("^SchedHandler-Scheduler$")
+                    ClickAndAnswer(Of SettingsScheduler)(xWindow, xWindow.miSchedulerProfileNew,
+                        Sub(d)
+                            d.tbSchedulerServiceName.Text = "Night"
+                            d.chkExecuteCmdActive.CheckState = CheckState.Checked
+                            d.miSchedulerSettingsOK.PerformClick()
+                        End Sub)
+                    Assert.Equal(1, xTaken.WaitDismissed(1))
+                End Using
+                Assert.Equal({"Night"}, Items(xWindow.lstSchedPlans))
+                Assert.Equal("/bin/true", New AppSettingsCollection().SettingsScheduler("Night").ExecuteCmd)
 
                 ' A disabled profile with no action is stored after a warning, and listed as disabled.
                 Dim xWarnings As Integer = xBox.Dismissed
@@ -283,17 +309,17 @@ Public Class WindowTests
             Thread.Sleep(1000)
             Assert.Equal("Log Screen (min.)", xWindow.btnLog.Text)
 
-            ' AutoUpdate, on as the window opens, fills the log box in the background; the menu
-            ' switches it off and on, and it is stored.
-            OnUI(xWindow, Sub() xWindow.miLogScreenUpdate.PerformClick())
-            Assert.False(New AppSettingsCollection().AutoLogUpdate)
-            Dim xShown As String = xWindow.tbLog.Text
-            Assert.Contains("Logscreen minimized", xShown)
+            ' AutoUpdate, stored off, stays off as the window opens; the menu switches it on, which
+            ' fills the log box in the background, then off and on again, and it is stored.
+            Assert.False(xWindow.miLogScreenUpdate.Checked Or New AppSettingsCollection().AutoLogUpdate)
             OnUI(xWindow, Sub() xWindow.miLogScreenUpdate.PerformClick())
             Assert.True(New AppSettingsCollection().AutoLogUpdate)
-            Thread.Sleep(3000)
-            Assert.NotEqual(xShown, xWindow.tbLog.Text)
-            Assert.Contains("Automatically updating enabled.", xWindow.tbLog.Text)
+            Assert.True(WaitFor(Function() xWindow.tbLog.Text.Contains("Logscreen minimized"), 5))
+            OnUI(xWindow, Sub() xWindow.miLogScreenUpdate.PerformClick())
+            Assert.False(New AppSettingsCollection().AutoLogUpdate)
+            OnUI(xWindow, Sub() xWindow.miLogScreenUpdate.PerformClick())
+            Assert.True(New AppSettingsCollection().AutoLogUpdate)
+            Assert.True(WaitFor(Function() xWindow.tbLog.Text.Contains("Automatically updating disabled."), 5))
 
             OnUI(xWindow, Sub()
                               xWindow.tbLogToFileName.Text = "/tmp/sched-trace.txt"
@@ -306,6 +332,13 @@ Public Class WindowTests
 
             xWindow = StartForm(Function() New SchedHandler)
             Assert.Equal({"/tmp/sched-trace.txt", "4713"}, {xWindow.tbLogToFileName.Text, xWindow.nudPort.Text})
+
+            ' Tracing, on with a stored path, switched off stays off.
+            Assert.True(xWindow.chkTracingBasic.Checked)
+            OnUI(xWindow, Sub() xWindow.chkTracingBasic.CheckState = CheckState.Unchecked)
+            OnUI(xWindow, Sub() xWindow.miExit.PerformClick())
+            xWindow = StartForm(Function() New SchedHandler)
+            Assert.False(xWindow.chkTracingBasic.Checked Or New AppSettingsCollection().DoTracing)
         Finally
             CloseForm(xWindow)
         End Try
@@ -325,6 +358,23 @@ Public Class WindowTests
             Assert.True(WaitFor(Function() IO.File.Exists(xTrace) AndAlso IO.File.ReadAllText(xTrace).Contains("Scanning Listener"), 15))
             xWindow = StartForm(Function() New SchedHandler)
             Assert.True(WaitFor(Function() xWindow.m_Log.ToArray.Any(Function(l) l.EndsWith("PID changed to " & xService.Id)), 10))
+
+            ' A status connection that is reset, as by a killed service, ends the reading: each
+            ' line it sent is handled once.
+            xSettings.StatusPortBasic = 4716
+            xSettings.Save()
+            Dim xListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 4716)
+            xListener.Start()
+            CloseForm(xWindow)
+            xWindow = StartForm(Function() New SchedHandler)
+            Dim xStatus As Net.Sockets.Socket = xListener.AcceptSocket()
+            xStatus.Send(Text.Encoding.ASCII.GetBytes(String.Concat(Enumerable.Repeat("LOG@S@status line" & vbCrLf, 100))))
+            xStatus.LingerState = New Net.Sockets.LingerOption(True, 0)
+            xStatus.Close()
+            xListener.Stop()
+            Assert.True(WaitFor(Function() xWindow.m_Log.ToArray.Any(Function(l) l.EndsWith("status line")), 10))
+            Thread.Sleep(1000)
+            Assert.Equal(100, xWindow.m_Log.ToArray.Count(Function(l) l.EndsWith("status line")))
         Finally
             xService.Kill()
             If xWindow IsNot Nothing Then CloseForm(xWindow)
