@@ -134,7 +134,8 @@ Public MustInherit Class BaseCommand
             End If
 
             If pLine.Contains("UIDNEXT") Then
-                ' "* OK [UIDNEXT 4392] Predicted next UID" and "* STATUS INBOX (UIDNEXT 4392)" give 4392.
+                ' "* OK [UIDNEXT 4392] Predicted next UID" and "* STATUS INBOX (UIDNEXT 4392)" give
+                ' 4392.
                 Dim lAcutalUidNextEmailCount As Int64 = Regex.Match(pLine, "UIDNEXT\s+(?<num>\d+)").Result("${num}")
 
                 System.Diagnostics.Trace.WriteLine("ScanImapIdle: Mails *UIDNEXT*(first) for Mailbox *" & pMailboxName & "* are now #" & lAcutalUidNextEmailCount.ToString & " / old value was #" & pMailboxEmailUIDNEXT.ToString)
