@@ -1,3 +1,6 @@
+Imports Microsoft.VisualBasic
+Imports System
+Imports System.Windows.Forms
 Imports System.Runtime.InteropServices
 Imports System.Threading
 Imports Microsoft.WindowsMobile.PocketOutlook
