@@ -566,52 +566,46 @@ Public Class SchedLibClient
     ''' ten fields: start time, end time, then seven "X" flags. If the plan is inactive or empty, it
     ''' returns True and sets both outputs to -1.
     ''' </summary>
-    Public Shared Function TimeCheckingValid(ByVal CalcNextTimeDurations As Boolean, ByVal m_AppSettingsScheduler As AppSettingsScheduler, ByVal ScanTime As DateTime, ByRef TimeToNextValid As Long, ByRef TimeHowLongValid As Long) As Boolean
+    Public Shared Function TimeCheckingValid(ByVal CalcNextTimeDurations As Boolean, ByVal pAppSettingsScheduler As AppSettingsScheduler, ByVal ScanTime As DateTime, ByRef TimeToNextValid As Long, ByRef TimeHowLongValid As Long) As Boolean
 
-        Dim DoSunday As Short      'Sunday procession
+        Dim DoMonday As Short      'Monday procession
 
-        Dim DoMonday As Short      'Monday
         Dim DoTuesday As Short      'Tuesday
-        Dim DoWednesday As Short     'Wednesday
+        Dim DoWednesday As Short      'Wednesday
         Dim DoThursday As Short     'Thursday
         Dim DoFriday As Short     'Friday
-        Dim DoSaturday As Short      'Saturday
+        Dim DoSaturday As Short     'Saturday
+        Dim DoSunday As Short      'Sunday
 
         Dim TimeDurations As Long
         Dim TimeDurationsMini As Long
         Dim CounterTimesX As Integer
         Dim MinTimeStart As DateTime
         Dim MinTimeEnd As DateTime
-        If m_AppSettingsScheduler.TimePlanActive = True And Len("0" & m_AppSettingsScheduler.TimePlanList) > 1 Then
+        If pAppSettingsScheduler.TimePlanActive = True And Len("0" & pAppSettingsScheduler.TimePlanList) > 1 Then
 
-            Dim TimePlanList As String = m_AppSettingsScheduler.TimePlanList
+            Dim TimePlanList As String = pAppSettingsScheduler.TimePlanList
             Dim TimePlans() As String = Split(TimePlanList, ";")
             Dim TimePlan As String
-
-            Dim TimeNowMinuteAlways As DateTime
-
-            TimeNowMinuteAlways = ScanTime
 
             For Each TimePlan In TimePlans
 
                 If Len("0" & TimePlan) > 1 Then
                     Dim parts() As String = Split(TimePlan, "|")
-                    Dim newtime As Integer
-                    newtime = UBound(parts)
-                    If newtime = 9 Then
+                    If UBound(parts) = 9 Then
                         MinTimeStart = CDate("#1/1/2000 " & parts(0) & "#")
                         MinTimeEnd = CDate("#1/1/2000 " & parts(1) & "#")
                         ' The flags in parts(2) to parts(8) map to weekday numbers 1 to 7 as
                         ' counted by Weekday with FirstDayOfWeek.Monday, so parts(2) matches 1,
                         ' which is Monday. An unflagged day gets 0, which Weekday never returns,
                         ' so that day can never match.
-                        If parts(2) = "X" Then DoSunday = CShort(1) Else DoSunday = CShort(0)
-                        If parts(3) = "X" Then DoMonday = CShort(2) Else DoMonday = CShort(0)
-                        If parts(4) = "X" Then DoTuesday = CShort(3) Else DoTuesday = CShort(0)
-                        If parts(5) = "X" Then DoWednesday = CShort(4) Else DoWednesday = CShort(0)
-                        If parts(6) = "X" Then DoThursday = CShort(5) Else DoThursday = CShort(0)
-                        If parts(7) = "X" Then DoFriday = CShort(6) Else DoFriday = CShort(0)
-                        If parts(8) = "X" Then DoSaturday = CShort(7) Else DoSaturday = CShort(0)
+                        If parts(2) = "X" Then DoMonday = 1 Else DoMonday = 0
+                        If parts(3) = "X" Then DoTuesday = 2 Else DoTuesday = 0
+                        If parts(4) = "X" Then DoWednesday = 3 Else DoWednesday = 0
+                        If parts(5) = "X" Then DoThursday = 4 Else DoThursday = 0
+                        If parts(6) = "X" Then DoFriday = 5 Else DoFriday = 0
+                        If parts(7) = "X" Then DoSaturday = 6 Else DoSaturday = 0
+                        If parts(8) = "X" Then DoSunday = 7 Else DoSunday = 0
                     End If
 
 
@@ -624,17 +618,17 @@ Public Class SchedLibClient
                     ' only. With start 08:00, end 17:30 and now 09:15, they are 4500 and 29700. A
                     ' window whose end is earlier than its start never matches, because the two
                     ' values cannot both be non-negative.
-                    DiffSecondsToStart = CInt(DateDiff("s", TimeValue(CStr(MinTimeStart)), TimeValue(CStr(TimeNowMinuteAlways)), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))
-                    DiffSecondsToEnd = CInt(DateDiff("s", TimeValue(CStr(TimeNowMinuteAlways)), TimeValue(CStr(MinTimeEnd)), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))
+                    DiffSecondsToStart = CInt(DateDiff("s", TimeValue(CStr(MinTimeStart)), TimeValue(CStr(ScanTime)), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))
+                    DiffSecondsToEnd = CInt(DateDiff("s", TimeValue(CStr(ScanTime)), TimeValue(CStr(MinTimeEnd)), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))
 
-                    WeekDayNo = Weekday(TimeNowMinuteAlways, FirstDayOfWeek.Monday)
-                    If (DiffSecondsToEnd > -1 And DiffSecondsToStart > -1 And WeekDayNo = DoSunday) Or _
-                    (DiffSecondsToEnd > -1 And DiffSecondsToStart > -1 And WeekDayNo = DoMonday) Or _
+                    WeekDayNo = Weekday(ScanTime, FirstDayOfWeek.Monday)
+                    If (DiffSecondsToEnd > -1 And DiffSecondsToStart > -1 And WeekDayNo = DoMonday) Or _
                     (DiffSecondsToEnd > -1 And DiffSecondsToStart > -1 And WeekDayNo = DoTuesday) Or _
                     (DiffSecondsToEnd > -1 And DiffSecondsToStart > -1 And WeekDayNo = DoWednesday) Or _
                     (DiffSecondsToEnd > -1 And DiffSecondsToStart > -1 And WeekDayNo = DoThursday) Or _
                     (DiffSecondsToEnd > -1 And DiffSecondsToStart > -1 And WeekDayNo = DoFriday) Or _
-                    (DiffSecondsToEnd > -1 And DiffSecondsToStart > -1 And WeekDayNo = DoSaturday) Then
+                    (DiffSecondsToEnd > -1 And DiffSecondsToStart > -1 And WeekDayNo = DoSaturday) Or _
+                    (DiffSecondsToEnd > -1 And DiffSecondsToStart > -1 And WeekDayNo = DoSunday) Then
                         TimeCheckingValid = True
                     Else
                         TimeCheckingValid = False
@@ -647,7 +641,7 @@ Public Class SchedLibClient
                         ' from Monday is 1 on Monday. CounterTimesX is never set, so it adds 0.
                         ' StartTime1 to StartTime7 are that week's Monday to Sunday at the entry's
                         ' start time.
-                        StartMinimum = DateSerial(Year(TimeNowMinuteAlways), Month(TimeNowMinuteAlways), Day(TimeNowMinuteAlways) - (Weekday(TimeNowMinuteAlways, FirstDayOfWeek.Monday) - 1) + CInt(CounterTimesX))
+                        StartMinimum = DateSerial(Year(ScanTime), Month(ScanTime), Day(ScanTime) - (Weekday(ScanTime, FirstDayOfWeek.Monday) - 1) + CInt(CounterTimesX))
                         Dim TimeOfDay As New TimeSpan(Hour(MinTimeStart), Minute(MinTimeStart), Second(MinTimeStart))
 
                         Dim StartTime1 As DateTime
@@ -667,15 +661,15 @@ Public Class SchedLibClient
                         StartTime7 = DateAdd(DateInterval.Day, 6, StartTime1)
 
 
-                        If DoSunday > 0 Then
-                            ' tu tatsächlich SUN !
-                            If StartTime1 < TimeNowMinuteAlways Then StartTime1 = DateAdd(DateInterval.Day, 7, StartTime1)
-                            TimeDurations = DateDiff("s", TimeNowMinuteAlways, StartTime1, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                        If DoMonday > 0 Then
+                            ' tu tatsächlich MON !
+                            If StartTime1 < ScanTime Then StartTime1 = DateAdd(DateInterval.Day, 7, StartTime1)
+                            TimeDurations = DateDiff("s", ScanTime, StartTime1, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                             ' This keeps the smallest positive wait. The "= 0" test lets the first
                             ' value in. TimeDurationsMini is declared outside the entry loop, so
                             ' the minimum covers all entries checked so far.
                             If (TimeDurations > 0 And TimeDurations < TimeDurationsMini) Or TimeDurationsMini = 0 Then TimeDurationsMini = TimeDurations
-                            If TimeCheckingValid And WeekDayNo = DoSunday Then
+                            If TimeCheckingValid And WeekDayNo = DoMonday Then
                                 ' On a match, this is the number of seconds left until the
                                 ' window's end. Connect adds it to Now to get the time at which it
                                 ' closes the connection.
@@ -683,20 +677,10 @@ Public Class SchedLibClient
                             End If
                         End If
 
-                        If DoMonday > 0 Then
-                            ' tu tatsächlich MON !
-                            If StartTime2 < TimeNowMinuteAlways Then StartTime2 = DateAdd(DateInterval.Day, 7, StartTime2)
-                            TimeDurations = DateDiff("s", TimeNowMinuteAlways, StartTime2, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
-                            If (TimeDurations > 0 And TimeDurations < TimeDurationsMini) Or TimeDurationsMini = 0 Then TimeDurationsMini = TimeDurations
-                            If TimeCheckingValid And WeekDayNo = DoMonday Then
-                                TimeHowLongValid = DiffSecondsToEnd
-                            End If
-                        End If
-
                         If DoTuesday > 0 Then
                             ' tu tatsächlich TUE !
-                            If StartTime3 < TimeNowMinuteAlways Then StartTime3 = DateAdd(DateInterval.Day, 7, StartTime3)
-                            TimeDurations = DateDiff("s", TimeNowMinuteAlways, StartTime3, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                            If StartTime2 < ScanTime Then StartTime2 = DateAdd(DateInterval.Day, 7, StartTime2)
+                            TimeDurations = DateDiff("s", ScanTime, StartTime2, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                             If (TimeDurations > 0 And TimeDurations < TimeDurationsMini) Or TimeDurationsMini = 0 Then TimeDurationsMini = TimeDurations
                             If TimeCheckingValid And WeekDayNo = DoTuesday Then
                                 TimeHowLongValid = DiffSecondsToEnd
@@ -705,8 +689,8 @@ Public Class SchedLibClient
 
                         If DoWednesday > 0 Then
                             ' tu tatsächlich WED !
-                            If StartTime4 < TimeNowMinuteAlways Then StartTime4 = DateAdd(DateInterval.Day, 7, StartTime4)
-                            TimeDurations = DateDiff("s", TimeNowMinuteAlways, StartTime4, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                            If StartTime3 < ScanTime Then StartTime3 = DateAdd(DateInterval.Day, 7, StartTime3)
+                            TimeDurations = DateDiff("s", ScanTime, StartTime3, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                             If (TimeDurations > 0 And TimeDurations < TimeDurationsMini) Or TimeDurationsMini = 0 Then TimeDurationsMini = TimeDurations
                             If TimeCheckingValid And WeekDayNo = DoWednesday Then
                                 TimeHowLongValid = DiffSecondsToEnd
@@ -715,8 +699,8 @@ Public Class SchedLibClient
 
                         If DoThursday > 0 Then
                             ' tu tatsächlich THU !
-                            If StartTime5 < TimeNowMinuteAlways Then StartTime5 = DateAdd(DateInterval.Day, 7, StartTime5)
-                            TimeDurations = DateDiff("s", TimeNowMinuteAlways, StartTime5, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                            If StartTime4 < ScanTime Then StartTime4 = DateAdd(DateInterval.Day, 7, StartTime4)
+                            TimeDurations = DateDiff("s", ScanTime, StartTime4, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                             If (TimeDurations > 0 And TimeDurations < TimeDurationsMini) Or TimeDurationsMini = 0 Then TimeDurationsMini = TimeDurations
                             If TimeCheckingValid And WeekDayNo = DoThursday Then
                                 TimeHowLongValid = DiffSecondsToEnd
@@ -725,8 +709,8 @@ Public Class SchedLibClient
 
                         If DoFriday > 0 Then
                             ' tu tatsächlich FRI !
-                            If StartTime6 < TimeNowMinuteAlways Then StartTime6 = DateAdd(DateInterval.Day, 7, StartTime6)
-                            TimeDurations = DateDiff("s", TimeNowMinuteAlways, StartTime6, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                            If StartTime5 < ScanTime Then StartTime5 = DateAdd(DateInterval.Day, 7, StartTime5)
+                            TimeDurations = DateDiff("s", ScanTime, StartTime5, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                             If (TimeDurations > 0 And TimeDurations < TimeDurationsMini) Or TimeDurationsMini = 0 Then TimeDurationsMini = TimeDurations
                             If TimeCheckingValid And WeekDayNo = DoFriday Then
                                 TimeHowLongValid = DiffSecondsToEnd
@@ -735,10 +719,20 @@ Public Class SchedLibClient
 
                         If DoSaturday > 0 Then
                             ' tu tatsächlich SAT !
-                            If StartTime7 < TimeNowMinuteAlways Then StartTime7 = DateAdd(DateInterval.Day, 7, StartTime7)
-                            TimeDurations = DateDiff("s", TimeNowMinuteAlways, StartTime7, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                            If StartTime6 < ScanTime Then StartTime6 = DateAdd(DateInterval.Day, 7, StartTime6)
+                            TimeDurations = DateDiff("s", ScanTime, StartTime6, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                             If (TimeDurations > 0 And TimeDurations < TimeDurationsMini) Or TimeDurationsMini = 0 Then TimeDurationsMini = TimeDurations
                             If TimeCheckingValid And WeekDayNo = DoSaturday Then
+                                TimeHowLongValid = DiffSecondsToEnd
+                            End If
+                        End If
+
+                        If DoSunday > 0 Then
+                            ' tu tatsächlich SUN !
+                            If StartTime7 < ScanTime Then StartTime7 = DateAdd(DateInterval.Day, 7, StartTime7)
+                            TimeDurations = DateDiff("s", ScanTime, StartTime7, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                            If (TimeDurations > 0 And TimeDurations < TimeDurationsMini) Or TimeDurationsMini = 0 Then TimeDurationsMini = TimeDurations
+                            If TimeCheckingValid And WeekDayNo = DoSunday Then
                                 TimeHowLongValid = DiffSecondsToEnd
                             End If
                         End If
