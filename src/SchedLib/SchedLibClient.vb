@@ -767,11 +767,11 @@ Public Class SchedLibClient
     ''' Runs the plan steps in a fixed order: mailbox sync, command, process kill, sound, radio,
     ''' Bluetooth. Only the kill, sound and Bluetooth steps catch their own errors.
     ''' </summary>
-    Public Shared Function ExecutePlanDoIt(ByVal m_AppSettingsScheduler As AppSettingsScheduler) As Boolean
+    Public Shared Function ExecutePlanDoIt(ByVal pAppSettingsScheduler As AppSettingsScheduler) As Boolean
 
-        If m_AppSettingsScheduler.ExecutePollMailboxActive = True And Len("0" & m_AppSettingsScheduler.ExecutePollMailboxList) > 1 Then
+        If pAppSettingsScheduler.ExecutePollMailboxActive = True And Len("0" & pAppSettingsScheduler.ExecutePollMailboxList) > 1 Then
 
-            Dim ExecutePollMailboxList As String = m_AppSettingsScheduler.ExecutePollMailboxList
+            Dim ExecutePollMailboxList As String = pAppSettingsScheduler.ExecutePollMailboxList
             Dim ExecutePollMailboxs() As String = Split(ExecutePollMailboxList, ";")
             Dim ExecutePollMailbox As String
 
@@ -800,28 +800,28 @@ Public Class SchedLibClient
         End If
 
         ' ExecutePlanCommand
-        If m_AppSettingsScheduler.ExecuteCmdActive = True And Len("0" & m_AppSettingsScheduler.ExecuteCmd) > 1 Then
+        If pAppSettingsScheduler.ExecuteCmdActive = True And Len("0" & pAppSettingsScheduler.ExecuteCmd) > 1 Then
             ' The quotes keep a program path that contains spaces as one name.
-            Shell("""" & m_AppSettingsScheduler.ExecuteCmd & """", AppWinStyle.Hide)
-            Trace.WriteLine("ExecuteCommand: *" & m_AppSettingsScheduler.ExecuteCmd)
+            Shell("""" & pAppSettingsScheduler.ExecuteCmd & """", AppWinStyle.Hide)
+            Trace.WriteLine("ExecuteCommand: *" & pAppSettingsScheduler.ExecuteCmd)
         End If
 
         ' ExecutePlanKill
-        If m_AppSettingsScheduler.ExecuteKillActive = True And Len("0" & m_AppSettingsScheduler.ExecuteKill) > 1 Then
+        If pAppSettingsScheduler.ExecuteKillActive = True And Len("0" & pAppSettingsScheduler.ExecuteKill) > 1 Then
             Try
-                Dim iStatus As Integer = TaskCMD.SearchTask(m_AppSettingsScheduler.ExecuteKill)
+                Dim iStatus As Integer = TaskCMD.SearchTask(pAppSettingsScheduler.ExecuteKill)
                 ' SearchTask returns how many instances are running. A kill is tried only when at
                 ' least one is found.
                 If iStatus > 0 Then
-                    Trace.WriteLine("ExecuteKill: Service *" & m_AppSettingsScheduler.ExecuteKill & "* seems to be running " & iStatus.ToString & " times.")
-                    Trace.WriteLine("ExecuteKill: Service *" & m_AppSettingsScheduler.ExecuteKill & "* will be stopped(killed)  now.")
-                    If TaskCMD.KillTask(m_AppSettingsScheduler.ExecuteKill) > 0 Then
-                        Trace.WriteLine("ExecuteKill: Service *" & m_AppSettingsScheduler.ExecuteKill & "* is now stopped.")
+                    Trace.WriteLine("ExecuteKill: Service *" & pAppSettingsScheduler.ExecuteKill & "* seems to be running " & iStatus.ToString & " times.")
+                    Trace.WriteLine("ExecuteKill: Service *" & pAppSettingsScheduler.ExecuteKill & "* will be stopped(killed)  now.")
+                    If TaskCMD.KillTask(pAppSettingsScheduler.ExecuteKill) > 0 Then
+                        Trace.WriteLine("ExecuteKill: Service *" & pAppSettingsScheduler.ExecuteKill & "* is now stopped.")
                     Else
-                        Trace.WriteLine("ExecuteKill: Tried to kill Service *" & m_AppSettingsScheduler.ExecuteKill & "*, but it seems to be, that it can't be killed")
+                        Trace.WriteLine("ExecuteKill: Tried to kill Service *" & pAppSettingsScheduler.ExecuteKill & "*, but it seems to be, that it can't be killed")
                     End If
                 Else
-                    Trace.WriteLine("ExecuteKill: Service *" & m_AppSettingsScheduler.ExecuteKill & "* was not running.")
+                    Trace.WriteLine("ExecuteKill: Service *" & pAppSettingsScheduler.ExecuteKill & "* was not running.")
                 End If
             Catch ex As Exception
                 Trace.WriteLine("ExecuteKill: Error Message: " & ex.Message)
@@ -830,10 +830,10 @@ Public Class SchedLibClient
 
         ' ExecutePlaySound
 
-        If m_AppSettingsScheduler.ExecutePlaySoundActive = True And Len("0" & m_AppSettingsScheduler.ExecutePlaySound) > 1 Then
+        If pAppSettingsScheduler.ExecutePlaySoundActive = True And Len("0" & pAppSettingsScheduler.ExecutePlaySound) > 1 Then
             Try
-                NativeFuncs.PlaySound(m_AppSettingsScheduler.ExecutePlaySound)
-                Trace.WriteLine("ExecutePlaySound: Played sound file: " & m_AppSettingsScheduler.ExecutePlaySound)
+                NativeFuncs.PlaySound(pAppSettingsScheduler.ExecutePlaySound)
+                Trace.WriteLine("ExecutePlaySound: Played sound file: " & pAppSettingsScheduler.ExecutePlaySound)
             Catch ex As Exception
                 Trace.WriteLine("ExecutePlaySound: Error Message: " & ex.Message)
             End Try
@@ -842,16 +842,16 @@ Public Class SchedLibClient
         Call PhoneRadio.Switch_RADIO(1)
 
         ' -------- SWITCH BLUETOOTH ----------
-        If m_AppSettingsScheduler.ExecuteSwitchBluetoothActive = True Then
+        If pAppSettingsScheduler.ExecuteSwitchBluetoothActive = True Then
             Try
                 Trace.WriteLine("ExecuteSwitchBluetooth now.")
                 ' Only one Bluetooth action is applied. Off is checked first, then On, then
                 ' Toggle.
-                If m_AppSettingsScheduler.ExecuteSwitchBluetoothOff = True Then
+                If pAppSettingsScheduler.ExecuteSwitchBluetoothOff = True Then
                     Switching.Switch_BT(0)
-                ElseIf m_AppSettingsScheduler.ExecuteSwitchBluetoothOn = True Then
+                ElseIf pAppSettingsScheduler.ExecuteSwitchBluetoothOn = True Then
                     Switching.Switch_BT(1)
-                ElseIf m_AppSettingsScheduler.ExecuteSwitchBluetoothToggle = True Then
+                ElseIf pAppSettingsScheduler.ExecuteSwitchBluetoothToggle = True Then
                     Switching.Switch_BT(2)
                 End If
 
