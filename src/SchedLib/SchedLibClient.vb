@@ -182,7 +182,7 @@ Public Class SchedLibClient
         logincommand.Send()
     End Sub
 
-    Private Sub Logonout()
+    Private Sub Logout()
         Dim logoutcommand As New LogoutCommand(Me)
         m_RunningCommands.Add(logoutcommand)
         logoutcommand.Send()
@@ -237,9 +237,6 @@ Public Class SchedLibClient
 
         ' check timeplan
 
-        Dim TimePlanActive As Boolean = pAppSettingsScheduler.TimePlanActive
-        Dim TimePlanList As String = pAppSettingsScheduler.TimePlanList
-
         Dim TimeToNextValid As Long
         Dim TimeHowLongValid As Long
 
@@ -254,9 +251,6 @@ Public Class SchedLibClient
         Dim TimeNext As DateTime
 
         TimeNext = DateAdd(DateInterval.Second, TimeHowLongValid, Now())
-
-        Dim mod1 As String
-        mod1 = Win32.SetupName & "_ImapIdle_ConnectedToMailbox_" & pMailboxName
 
         SetUpSocket()
         Touch()
@@ -275,7 +269,7 @@ Public Class SchedLibClient
                 Else
                     Trace.WriteLine("ScanImapIdle: Timeplan not valid any more. Closing connection for ImapIdle mailbox: " & pMailboxName)
                 End If
-                Logonout()
+                Logout()
                 Exit While
             End If
 
@@ -284,11 +278,6 @@ Public Class SchedLibClient
 
             Dim ReadingTest As Boolean
             ReadingTest = True
-
-            Dim ReadPumpEXC As CantContinueException
-            Dim Exc As Exception
-            Dim ReadingTimeOutEXC As TimeoutException
-            Dim ReadingEXC As Exception
 
             Try
 
@@ -304,15 +293,10 @@ Public Class SchedLibClient
                     pMailboxEmailEXISTSDiff, _
                     pMailboxEmailUIDNEXT, pAppSettingsScheduler)
 
-                Dim i As DateTime
-                i = DateTime.Now
-                Dim xi As TimeSpan
-                xi = i.Subtract(m_LastRefreshSocketReset)
-                Dim x As New TimeSpan(0, 0, m_RefreshSocketReset)
                 ' Once more than m_RefreshSocketReset seconds have passed since the last Touch,
                 ' the time plan is checked again. If the plan is still valid, IDLE is renewed and
                 ' TimeNext is moved. Otherwise the session logs out.
-                If xi > x Then
+                If DateTime.Now.Subtract(m_LastRefreshSocketReset) > New TimeSpan(0, 0, m_RefreshSocketReset) Then
                     Trace.WriteLine("ScanImapIdle: Connection is established and *refresh socket* has expired. Reset Socket for ImapIdle mailbox: " & pMailboxName)
                     TimeCheck = TimeCheckingValid(True, pAppSettingsScheduler, Now(), TimeToNextValid, TimeHowLongValid)
                     If TimeCheck = True And TimeHowLongValid = -1 Then
@@ -323,7 +307,7 @@ Public Class SchedLibClient
                     TimeNext = DateAdd(DateInterval.Second, TimeHowLongValid, Now())
                     If TimeCheck = False Then
                         Trace.WriteLine("ScanImapIdle: TimePlan not valid anymore. Closing connection to Imap Idle mailbox: *" & pMailboxName & "*.")
-                        Logonout()
+                        Logout()
                         Exit While
                     Else
                         ResetIdle()
@@ -334,17 +318,15 @@ Public Class SchedLibClient
                 ReadPumpTest = False
 
             Catch ex1 As CantContinueException
-                ReadPumpEXC = ex1
-                Trace.WriteLine("ScanImapIdle: Readpump: Round #" & CStr(WhileCount) & ". CantContinue exception for mailbox: " & pMailboxName & ". Error Message:" & ReadPumpEXC.Message)
+                Trace.WriteLine("ScanImapIdle: Readpump: Round #" & CStr(WhileCount) & ". CantContinue exception for mailbox: " & pMailboxName & ". Error Message:" & ex1.Message)
                 Throw
 
             Catch ex As Exception
                 ' On a generic error the session is logged out and a new socket is set up before
                 ' the exception is passed on. CantContinueException above is passed on without
                 ' either step.
-                Exc = ex
-                Trace.WriteLine("ScanImapIdle: Readpump: Round #" & CStr(WhileCount) & ". Generic exception for mailbox: " & pMailboxName & ". Error Message:" & Exc.Message)
-                Logonout()
+                Trace.WriteLine("ScanImapIdle: Readpump: Round #" & CStr(WhileCount) & ". Generic exception for mailbox: " & pMailboxName & ". Error Message:" & ex.Message)
+                Logout()
                 SetUpSocket()
                 Throw
 
@@ -361,7 +343,7 @@ Public Class SchedLibClient
                     Else
                         Trace.WriteLine("ScanImapIdle: Timeplan not valid any more. Closing connection for ImapIdle mailbox: " & pMailboxName)
                     End If
-                    Logonout()
+                    Logout()
                     Exit While
                 End If
 
@@ -372,7 +354,6 @@ Public Class SchedLibClient
                 ReadingTest = False
 
             Catch ex2 As TimeoutException
-                ReadingTimeOutEXC = ex2
                 ' Nothing was read, so the next ReadPump gets no data of an earlier round again.
                 ReceivedData = ""
                 T = Now()
@@ -390,8 +371,7 @@ Public Class SchedLibClient
                 End If
 
             Catch ex As Exception
-                ReadingEXC = ex
-                Trace.WriteLine("ScanImapIdle: Reading: Round #" & CStr(WhileCount) & ". Generic exception for mailbox: " & pMailboxName & ". Error Message:" & ReadingEXC.Message)
+                Trace.WriteLine("ScanImapIdle: Reading: Round #" & CStr(WhileCount) & ". Generic exception for mailbox: " & pMailboxName & ". Error Message:" & ex.Message)
                 SetUpSocket()
                 ResetIdle()
                 Throw
@@ -533,7 +513,7 @@ Public Class SchedLibClient
                 ' concatenates as empty. When a server is given, DNS resolution alone decides the
                 ' result.
                 If Len(server & "_") > 1 Then
-                    Dim myIPHost1 As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(server)
+                    System.Net.Dns.GetHostEntry(server)
                     Return True
                 End If
 
