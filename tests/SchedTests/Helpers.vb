@@ -93,12 +93,20 @@ Public Module Fixtures
 
     Public Const DovecotMail As String = "/tmp/sched-dovecot/mail/sched"
 
+    ''' <summary>
+    ''' A condition that throws counts as not met yet: a copy of the window's log queue can fail
+    ''' while the status thread adds to it.
+    ''' </summary>
     Public Function WaitFor(ByVal pCondition As Func(Of Boolean), ByVal pSeconds As Integer) As Boolean
         Dim xEnd As DateTime = Now.AddSeconds(pSeconds)
-        While Not pCondition() And Now < xEnd
+        Do
+            Try
+                If pCondition() Then Return True
+            Catch ex As ArgumentException
+            End Try
+            If Now > xEnd Then Return False
             Thread.Sleep(200)
-        End While
-        Return pCondition()
+        Loop
     End Function
 
     ''' <summary>
