@@ -120,7 +120,10 @@ Public Class ServiceTests
         xSettings.SettingsScheduler.Clear()
         Dim xProfile As AppSettingsScheduler = NewProfile("Later")
         xProfile.TimePlanActive = True
-        xProfile.TimePlanList = Now.AddSeconds(3).ToString("HH:mm:ss") & "|" & Now.AddMinutes(5).ToString("HH:mm:ss") & "|X|X|X|X|X|X|X|;"
+        ' A window ends the day it begins: near midnight it ends at 23:59:59.
+        Dim xStart As DateTime = Now.AddSeconds(3)
+        Dim xEnd As DateTime = If(xStart.AddMinutes(5).Date = xStart.Date, xStart.AddMinutes(5), xStart.Date.AddDays(1).AddSeconds(-1))
+        xProfile.TimePlanList = xStart.ToString("HH:mm:ss") & "|" & xEnd.ToString("HH:mm:ss") & "|X|X|X|X|X|X|X|;"
         xProfile.ScanWheelTimeActive = True
         xProfile.ScanWheelTime = 1
         xProfile.ExecuteCmdActive = True
