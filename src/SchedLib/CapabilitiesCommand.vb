@@ -40,8 +40,7 @@ Public Class CapabilitiesCommand
 
     Public Overrides Sub Send()
 
-        Dim cmd As String = CMD_NAME
-        SendCore(cmd)
+        SendCore(CMD_NAME)
 
     End Sub
 

@@ -40,9 +40,7 @@ Public Class LoginCommand
     Public Overrides Sub Send()
 
 
-        Dim cmd As String = CMD_NAME & " " & QuoteString(m_UserName) & " " & QuoteString(m_Password)
-
-        SendCore(cmd)
+        SendCore(CMD_NAME & " " & QuoteString(m_UserName) & " " & QuoteString(m_Password))
 
     End Sub
 

@@ -19,9 +19,7 @@ Public Class LogoutCommand
 
     Public Overrides Sub Send()
 
-        Dim cmd As String = CMD_NAME
-
-        SendCore(cmd)
+        SendCore(CMD_NAME)
 
     End Sub
 

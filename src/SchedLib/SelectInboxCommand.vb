@@ -17,8 +17,6 @@ Public Class SelectInboxCommand
 
     Public Overrides Sub Send()
 
-        Dim s As New StringBuilder
-
         ' Appending "1" also handles Nothing: Nothing or "" gives length 1, which selects INBOX.
         If Len(m_MailboxFolder & "1") > 1 Then
             ' The trailing ";" makes Split always end with an empty entry, and the loop skips it.
@@ -27,18 +25,17 @@ Public Class SelectInboxCommand
             End If
 
             Dim FldrList() As String = Split(m_MailboxFolder, ";")
-            Dim v() As String = Split(m_MailboxFolder, ";")
 
             For Each fld As String In FldrList
                 ' True only for empty entries: "Inbox;;Work;" sends SELECT "Inbox" and SELECT
                 ' "Work", both under the same tag.
                 If Len("0" & fld) <= 1 Then
                 Else
-                    SendCore("SELECT """ & fld & """")
+                    SendCore(CMD_NAME & " """ & fld & """")
                 End If
             Next
         Else
-            SendCore("SELECT ""INBOX""")
+            SendCore(CMD_NAME & " ""INBOX""")
         End If
 
 
