@@ -110,40 +110,40 @@ Public MustInherit Class BaseCommand
             If pLine.Contains("EXISTS") Then
                 ' "* 23 EXISTS" gives "23"; the string is converted implicitly to Int64.
                 Dim m As Match = Regex.Match(pLine, "\s+(?<num>\d+)\s+EXISTS")
-                Dim lAcutalExistsEmailCount As Int64 = m.Result("${num}")
+                Dim lActualExistsEmailCount As Int64 = m.Result("${num}")
 
-                System.Diagnostics.Trace.WriteLine("ScanImapIdle: Mails *EXISTS*(first) for Mailbox *" & pMailboxName & "* are now #" & lAcutalExistsEmailCount.ToString & " / old value was #" & pMailboxEmailEXISTS.ToString)
+                System.Diagnostics.Trace.WriteLine("ScanImapIdle: Mails *EXISTS*(first) for Mailbox *" & pMailboxName & "* are now #" & lActualExistsEmailCount.ToString & " / old value was #" & pMailboxEmailEXISTS.ToString)
 
                 ' In diff mode any change, including a drop, counts; otherwise only an increase
                 ' does.
                 If pMailboxEmailEXISTSDiff Then
-                    If lAcutalExistsEmailCount <> pMailboxEmailEXISTS Then
+                    If lActualExistsEmailCount <> pMailboxEmailEXISTS Then
                         m_LooksLikeNewEmailArraived = True
                         System.Diagnostics.Trace.WriteLine("ScanImapIdle: New (EXISTS <>) Emails arraived - looking now for extra check UIDNEXT.")
                     End If
                 Else
-                    If lAcutalExistsEmailCount > pMailboxEmailEXISTS Then
+                    If lActualExistsEmailCount > pMailboxEmailEXISTS Then
                         m_LooksLikeNewEmailArraived = True
                         System.Diagnostics.Trace.WriteLine("ScanImapIdle: New (EXISTS >) Emails arraived - looking now for extra check UIDNEXT.")
                     End If
                 End If
 
                 ' Written back through ByRef so the next comparison uses this count.
-                pMailboxEmailEXISTS = lAcutalExistsEmailCount
-                m_EXISTS_First = lAcutalExistsEmailCount
+                pMailboxEmailEXISTS = lActualExistsEmailCount
+                m_EXISTS_First = lActualExistsEmailCount
             End If
 
             If pLine.Contains("UIDNEXT") Then
                 ' "* OK [UIDNEXT 4392] Predicted next UID" and "* STATUS INBOX (UIDNEXT 4392)" give
                 ' 4392.
-                Dim lAcutalUidNextEmailCount As Int64 = Regex.Match(pLine, "UIDNEXT\s+(?<num>\d+)").Result("${num}")
+                Dim lActualUidNextEmailCount As Int64 = Regex.Match(pLine, "UIDNEXT\s+(?<num>\d+)").Result("${num}")
 
-                System.Diagnostics.Trace.WriteLine("ScanImapIdle: Mails *UIDNEXT*(first) for Mailbox *" & pMailboxName & "* are now #" & lAcutalUidNextEmailCount.ToString & " / old value was #" & pMailboxEmailUIDNEXT.ToString)
+                System.Diagnostics.Trace.WriteLine("ScanImapIdle: Mails *UIDNEXT*(first) for Mailbox *" & pMailboxName & "* are now #" & lActualUidNextEmailCount.ToString & " / old value was #" & pMailboxEmailUIDNEXT.ToString)
 
                 If pMailboxEmailEXISTSDiff Then
                     ' Jobs run if UIDNEXT changed or the EXISTS check above already flagged new
                     ' mail.
-                    If lAcutalUidNextEmailCount <> pMailboxEmailUIDNEXT Or m_LooksLikeNewEmailArraived = True Then
+                    If lActualUidNextEmailCount <> pMailboxEmailUIDNEXT Or m_LooksLikeNewEmailArraived = True Then
                         System.Diagnostics.Trace.WriteLine("ScanImapIdle: New (UIDNEXT <>) Emails arraived - looking now for Execute Job.")
 
                         System.Diagnostics.Trace.WriteLine("ScanImapIdle: New Emails arraived - doing Execute Jobs now.")
@@ -152,7 +152,7 @@ Public MustInherit Class BaseCommand
                         pMailboxEmailEXISTSDiff = False
                     End If
                 Else
-                    If lAcutalUidNextEmailCount > pMailboxEmailUIDNEXT Or m_LooksLikeNewEmailArraived = True Then
+                    If lActualUidNextEmailCount > pMailboxEmailUIDNEXT Or m_LooksLikeNewEmailArraived = True Then
                         System.Diagnostics.Trace.WriteLine("ScanImapIdle: New (UIDNEXT >) Emails arraived - looking now for Execute Job.")
 
                         System.Diagnostics.Trace.WriteLine("ScanImapIdle: New Emails arraived - doing Execute Jobs now.")
@@ -161,8 +161,8 @@ Public MustInherit Class BaseCommand
                 End If
 
                 ' Do    NOT    put pMailboxEmailUIDNEXT in Brackets !!!
-                pMailboxEmailUIDNEXT = lAcutalUidNextEmailCount
-                m_UIDNEXT_First = lAcutalUidNextEmailCount
+                pMailboxEmailUIDNEXT = lActualUidNextEmailCount
+                m_UIDNEXT_First = lActualUidNextEmailCount
                 ' Set only after UIDNEXT, so EXISTS lines that come before it are still counted.
                 m_OnlyOnFirstStart = True
             End If

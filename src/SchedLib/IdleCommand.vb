@@ -43,8 +43,8 @@ Public Class IdleCommand
         m_IsCompleted = True
 
         ' queue IDLE command again
-        Dim resfresh As New IdleCommand(m_Client)
-        m_Client.CmdQueue.Enqueue(resfresh)
+        Dim refresh As New IdleCommand(m_Client)
+        m_Client.CmdQueue.Enqueue(refresh)
     End Sub
 
     Public Overrides Function ProcessUntagged(ByVal pLine As String, _
@@ -58,9 +58,9 @@ Public Class IdleCommand
             If pLine.Contains("EXISTS") Then
                 ' "* 24 EXISTS" gives 24.
                 Dim m As Match = Regex.Match(pLine, "\s+(?<num>\d+)\s+EXISTS")
-                Dim lAcutalExistsEmailCount As Int64 = m.Result("${num}")
+                Dim lActualExistsEmailCount As Int64 = m.Result("${num}")
 
-                System.Diagnostics.Trace.WriteLine("ScanImapIdle: Mails *EXISTS* for Mailbox *" & pMailboxName & "* are now #" & lAcutalExistsEmailCount.ToString & " / old value was #" & pMailboxEmailEXISTS.ToString)
+                System.Diagnostics.Trace.WriteLine("ScanImapIdle: Mails *EXISTS* for Mailbox *" & pMailboxName & "* are now #" & lActualExistsEmailCount.ToString & " / old value was #" & pMailboxEmailEXISTS.ToString)
 
                 ' -1 is BaseCommand's unset marker.
                 If m_EXISTS_First > -1 Then
@@ -69,7 +69,7 @@ Public Class IdleCommand
 
                 ' Diff mode fires on any change once, then reverts to increase-only.
                 If pMailboxEmailEXISTSDiff Then
-                    If lAcutalExistsEmailCount <> pMailboxEmailEXISTS Then
+                    If lActualExistsEmailCount <> pMailboxEmailEXISTS Then
                         m_LooksLikeNewEmailArraived = True
                         System.Diagnostics.Trace.WriteLine("ScanImapIdle: New Emails arraived - doing Execute Jobs now.")
                         m_Client.RaiseExecutePlan(pAppSettingsScheduler)
@@ -77,15 +77,15 @@ Public Class IdleCommand
                     End If
                 Else
                     ' 23 to 24 fires; 24 to 22 does not.
-                    If lAcutalExistsEmailCount > pMailboxEmailEXISTS Then
+                    If lActualExistsEmailCount > pMailboxEmailEXISTS Then
                         m_LooksLikeNewEmailArraived = True
                         System.Diagnostics.Trace.WriteLine("ScanImapIdle: New Emails arraived - doing Execute Jobs now.")
                         m_Client.RaiseExecutePlan(pAppSettingsScheduler)
                     End If
                 End If
-                m_EXISTS = lAcutalExistsEmailCount
+                m_EXISTS = lActualExistsEmailCount
                 ' Stored back so the next EXISTS line compares against it.
-                pMailboxEmailEXISTS = lAcutalExistsEmailCount
+                pMailboxEmailEXISTS = lActualExistsEmailCount
             End If
 
             ' Returns True for every untagged line, including lines without EXISTS.
