@@ -138,20 +138,18 @@ Module Module1
                 Scheduler = .AppSettingsCollection.SettingsScheduler(.SchedulerServiceName)
                 M = .AppSettingsCollection.SettingsMailbox(.MailboxName)
 
-                Dim _sb As New System.Text.StringBuilder(1024)
-
                 ' Counts connect rounds for the exit log. Right("00000" & 7, 6) gives "000007".
                 ' Only the last six digits are kept.
                 Dim rnd As Integer = 0
                 Dim key As String
                 Dim FATALCRASH As Boolean = False
 
-                ' _s, _l and RES live outside the loop, so they carry across rounds. They are
-                ' reset only in the time-plan wait branch, and _s and _l only when
-                ' ScanImapIdleEmailEXISTSReset is set.
-                Dim _s As Integer = -1
-                Dim _l As Integer = -1
-                Dim RES As Boolean = True
+                ' _EXISTS, _UIDNEXT and _EXISTSDiff live outside the loop, so they carry across
+                ' rounds. They are reset only in the time-plan wait branch, and _EXISTS and _UIDNEXT
+                ' only when ScanImapIdleEmailEXISTSReset is set.
+                Dim _EXISTS As Integer = -1
+                Dim _UIDNEXT As Integer = -1
+                Dim _EXISTSDiff As Boolean = True
 
 
                 .Client = New SchedLibClient(M.Server, M.Port, M.PortSSL, M.RefreshSocketReset, M.RefreshSocketRead)
@@ -191,7 +189,7 @@ Module Module1
                                     Trace.WriteLine("ScanImapIdle: Connection to mailbox *" & Me.MailboxName & "*. Now will check Imap Idle Mailbox.")
                                     ' Blocks for the whole idle session. Control returns here only
                                     ' when the session ends or throws.
-                                    .Client.Connect(M.MailboxName, M.Username, M.Password, M.MailboxFolder, _s, RES, _l, Scheduler)
+                                    .Client.Connect(M.MailboxName, M.Username, M.Password, M.MailboxFolder, _EXISTS, _EXISTSDiff, _UIDNEXT, Scheduler)
                                     Trace.WriteLine("ScanImapIdle: Connection closed to mailbox *" & Me.MailboxName & "*. Now will proceed with handling for Imap Idle.")
 
 
@@ -256,11 +254,11 @@ Module Module1
                         ' state.
                         If Now > DateBasic Then MsgBox("Please help to hold the application on *FREEWARE* mode and DONATE my work !" & vbLf & "Otherwise i must sell it !" & vbLf & "How to do it ?" & vbLf & "Please look at XDA and search for *" & SchedLib.Win32.SetupName & "*" & vbLf & "There you'll find it on first posting" & vbLf & "Thank you - See you Dorian", MsgBoxStyle.OkOnly, "Please donate !!") : Exit Sub
                         If Scheduler.ScanImapIdleEmailEXISTSReset Then
-                            _s = -1
-                            _l = -1
+                            _EXISTS = -1
+                            _UIDNEXT = -1
                         End If
-                        ' RES is set back to True before every new time-plan window.
-                        RES = True
+                        ' _EXISTSDiff is set back to True before every new time-plan window.
+                        _EXISTSDiff = True
                     End If
                 Loop
 
@@ -282,9 +280,9 @@ Module Module1
                 Dim URL As String
 
                 If _strServerSource.Contains("http://") Then URL = _strServerSource Else URL = "http://" & _strServerSource
-                Dim _Active As Boolean = Scheduler.ScanNetworkConnectionUseSpecific
+                Dim _UseSpecific As Boolean = Scheduler.ScanNetworkConnectionUseSpecific
                 Dim _Strict As Boolean = Scheduler.ScanNetworkConnectionStrict
-                Dim _Super As Boolean = Scheduler.ScanNetworkConnectionAlternative
+                Dim _Alternative As Boolean = Scheduler.ScanNetworkConnectionAlternative
                 Dim _Connection As Integer = Scheduler.ScanNetworkConnection
                 Dim _Refresh As Integer = Scheduler.ScanNetworkConnectionRefresh
 
@@ -302,12 +300,12 @@ Module Module1
                     Dim _WaitSec As Long = -1
                     If Scheduler.TimePlanActive Then _WaitForTime = SchedLibClient.TimeCheckingValid(True, Scheduler, Now, _TimeBegin, _WaitSec) Else _WaitForTime = True
                     If _WaitForTime Then
-                        Dim _lOutLen As New System.Text.StringBuilder(1024)
+                        Dim _ErrorText As New System.Text.StringBuilder(1024)
                         ' First attempt uses the configured connection. A result of -1 is only
                         ' logged and the check continues.
-                        Dim cmr As Integer = NativeFuncs.ensureconnected(_lOutLen, URL, _Active, _Strict, _Connection)
+                        Dim cmr As Integer = NativeFuncs.ensureconnected(_ErrorText, URL, _UseSpecific, _Strict, _Connection)
                         If cmr = -1 Then
-                            Trace.WriteLine("ScanNetworkConnection: Connection Manager: can't ensure connected-continuing anyway." & _lOutLen.ToString)
+                            Trace.WriteLine("ScanNetworkConnection: Connection Manager: can't ensure connected-continuing anyway." & _ErrorText.ToString)
                         Else
                             Trace.WriteLine("ScanNetworkConnection: Connection Manager: ready and seems to be working.")
                         End If
@@ -364,11 +362,11 @@ Module Module1
                                 ' the native call, and InpChkConn - 1 indexes the list. With
                                 ' connmax = 3, connections 1, 2 and 3 are tried. An empty list
                                 ' tries nothing.
-                                If (_Super) Then
+                                If (_Alternative) Then
                                     InpChkConn = 1
                                     While InpChkConn < connmax + 1
 
-                                        Dim _cres As Integer = NativeFuncs.ensureconnected(_lOutLen, URL, True, _Strict, InpChkConn)
+                                        Dim _cres As Integer = NativeFuncs.ensureconnected(_ErrorText, URL, True, _Strict, InpChkConn)
                                         If _cres = -1 Then
                                             Trace.WriteLine("ScanNetworkConnection: Multi/" & _
                                                 connstrict & _
@@ -415,10 +413,10 @@ Module Module1
 
                                 Else
                                     ' Single mode tries only the configured connection, using the
-                                    ' _Active flag instead of forcing it.
+                                    ' _UseSpecific flag instead of forcing it.
                                     InpChkConn = _Connection
 
-                                    Dim _cres As Integer = NativeFuncs.ensureconnected(_lOutLen, URL, _Active, _Strict, InpChkConn)
+                                    Dim _cres As Integer = NativeFuncs.ensureconnected(_ErrorText, URL, _UseSpecific, _Strict, InpChkConn)
                                     If _cres = -1 Then
                                         Trace.WriteLine("ScanNetworkConnection: Singl/" & _
                                             connstrict & _
@@ -557,7 +555,7 @@ Module Module1
                 Try
                     ' Nothing & "_" is "_", so only a non-empty name reaches DNS.
                     If Len(server & "_") > 1 Then
-                        Dim hostInfo As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(server)
+                        System.Net.Dns.GetHostEntry(server)
 
                         Return True
                     End If
@@ -598,9 +596,7 @@ Module Module1
                 Dim Scheduler As AppSettingsScheduler
                 ' MailboxName holds the scheduler service name for this worker, as set in Main.
                 Scheduler = .AppSettingsCollection.SettingsScheduler(.MailboxName)
-                Dim _WheelTime As Integer = Scheduler.ScanWheelTime
                 Dim _TimePlanActive As Boolean = Scheduler.TimePlanActive
-                Dim _TimePlanList As String = Scheduler.TimePlanList
 
                 Dim key As String
                 Dim rnd As Integer
@@ -706,9 +702,7 @@ Module Module1
 
                 Dim Scheduler As AppSettingsScheduler
                 Scheduler = .AppSettingsCollection.SettingsScheduler(.MailboxName)
-                Dim _WheelTime As Integer = Scheduler.ScanPowerHeartbeat
                 Dim _TimePlanActive As Boolean = Scheduler.TimePlanActive
-                Dim _TimePlanList As String = Scheduler.TimePlanList
 
                 Dim key As String
                 Dim rnd As Integer
@@ -932,9 +926,9 @@ Module Module1
             Dim settings As New AppSettingsCollection()
 
 
-            Dim _hPowerHeartbeatWaiter As IntPtr
-            Dim PowerHeartbeatMailboxNotSpecified As Boolean
-            Dim NetworkConnectionNotSpecified As Boolean
+            Dim _hOldCursor As IntPtr
+            Dim PowerHeartbeatSpecified As Boolean
+            Dim NetworkConnectionSpecified As Boolean
             Dim _iCntThreads As Integer
 
             ' The status listener is started only when tracing is enabled.
@@ -945,8 +939,8 @@ Module Module1
                 Trace.WriteLine("###################################################################")
                 Trace.WriteLine(SchedLib.Win32.ServicePrg & ": Starting Scheduler Service on time: " & Now.ToString("yyyy-MM-dd\/HH:mm:ss"))
 
-                Dim _RefreshSocketListen As New ListenerManager(settings.StatusPortBasic)
-                Dim _ListenerThread As New Thread(AddressOf _RefreshSocketListen.WorkerThreadListen)
+                Dim _ListenerManager As New ListenerManager(settings.StatusPortBasic)
+                Dim _ListenerThread As New Thread(AddressOf _ListenerManager.WorkerThreadListen)
                 _iCntThreads += 1
                 Trace.WriteLine("Creating thread (#" & _iCntThreads & _
                     ") for Scanning Listener on ServicePort: " & settings.StatusPortBasic.ToString)
@@ -957,27 +951,27 @@ Module Module1
                 ' Only the first active scheduler with a non-empty network server gets a network
                 ' worker. The flag below marks that one has been created.
                 If Scheduler.SchedulerServiceActive And Scheduler.ScanNetworkConnectionActive And Len("0" & Scheduler.ScanNetworkConnectionServer) > 1 And _
-                    NetworkConnectionNotSpecified = False Then
+                    NetworkConnectionSpecified = False Then
 
-                    Dim _NetworkConnectionRefreshSocket As New ThreadManager(settings, Scheduler.SchedulerServiceName, Scheduler.SchedulerServiceName, True)
-                    Dim NetworkConnectionThread As New Thread(AddressOf _NetworkConnectionRefreshSocket.WorkerThreadScanNetworkConnection)
+                    Dim _NetworkConnectionWaiter As New ThreadManager(settings, Scheduler.SchedulerServiceName, Scheduler.SchedulerServiceName, True)
+                    Dim NetworkConnectionThread As New Thread(AddressOf _NetworkConnectionWaiter.WorkerThreadScanNetworkConnection)
                     _iCntThreads += 1
                     Trace.WriteLine("Creating thread (#" & _iCntThreads & _
                         ") for Scanning NetworkConnection: *" & Scheduler.ScanNetworkConnectionServer & _
                         "*. Full line: " & NetworkConnectionThread.ToString)
 
-                    NetworkConnectionNotSpecified = True
+                    NetworkConnectionSpecified = True
                     NetworkConnectionThread.Start()
 
                 End If
             Next
             ' With no network worker, both flags are set to True so the IMAP workers connect
             ' without waiting for a check.
-            If NetworkConnectionNotSpecified = False Then SchedLib.SchedLibClient.NETWORKCONNECTIONUP = True : SchedLib.SchedLibClient.NETWORKCONNECTIONUP_CHECKED = True
+            If NetworkConnectionSpecified = False Then SchedLib.SchedLibClient.NETWORKCONNECTIONUP = True : SchedLib.SchedLibClient.NETWORKCONNECTIONUP_CHECKED = True
 
             For Each Scheduler As AppSettingsScheduler In settings.SettingsScheduler.Values
                 ' Only one heartbeat worker is started, for the first matching scheduler.
-                If Scheduler.SchedulerServiceActive And Scheduler.ScanPowerHeartbeatActive And PowerHeartbeatMailboxNotSpecified = False Then
+                If Scheduler.SchedulerServiceActive And Scheduler.ScanPowerHeartbeatActive And PowerHeartbeatSpecified = False Then
 
                     Dim _PowerHeartbeatWaiter As New ThreadManager(settings, Scheduler.SchedulerServiceName, Scheduler.SchedulerServiceName, True)
                     Dim PowerHeartbeatThread As New Thread(AddressOf _PowerHeartbeatWaiter.WorkerThreadPowerHeartbeat)
@@ -986,7 +980,7 @@ Module Module1
                         ") for Scanning PowerHeartbeat: *" & Scheduler.ScanPowerHeartbeat & _
                         "*. Full line: " & PowerHeartbeatThread.ToString)
 
-                    PowerHeartbeatMailboxNotSpecified = True
+                    PowerHeartbeatSpecified = True
                     PowerHeartbeatThread.Start()
 
                 End If
@@ -1041,8 +1035,8 @@ Module Module1
 
 
             ' SetCursor with IntPtr.Zero clears the cursor and returns the previous one.
-            _hPowerHeartbeatWaiter = SchedLib.NativeFuncs.SetCursor(IntPtr.Zero)
-            SchedLib.Win32.CloseHandle(_hPowerHeartbeatWaiter)
+            _hOldCursor = SchedLib.NativeFuncs.SetCursor(IntPtr.Zero)
+            SchedLib.Win32.CloseHandle(_hOldCursor)
 
         End If
 
