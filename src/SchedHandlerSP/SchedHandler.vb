@@ -82,7 +82,7 @@ Public Class SchedHandler
                         Try
                             AddText(mySb.ToString)
                             SelectionEnd(TextLen)
-                            ScrollBotton()
+                            ScrollBottom()
 
                         Catch ex As Exception
 
@@ -124,11 +124,11 @@ Public Class SchedHandler
     End Function
 
     Delegate Sub DelgScrollToCaret()
-    Private Function ScrollBotton() As Integer
+    Private Function ScrollBottom() As Integer
         ' Same marshalling as AddText. ScrollToCaret brings the caret set by SelectionEnd into
         ' view.
         If tbLog.InvokeRequired Then
-            Dim d As New DelgScrollToCaret(AddressOf ScrollBotton)
+            Dim d As New DelgScrollToCaret(AddressOf ScrollBottom)
             Invoke(d)
         Else
             Me.tbLog.ScrollToCaret()
@@ -332,15 +332,11 @@ Public Class SchedHandler
         ' Only mailboxes with IMAP idle switched on are offered in the dialog.
         For Each xsetM As SchedLib.AppSettingsMailbox In xsettings.SettingsMailbox.Values
             If xsetM.MailboxActiveIdle Then
-                Dim xboxname As String = xsetM.MailboxName
-
-                xSettingsScheduler.lstMailboxes.Items.Add(xboxname)
+                xSettingsScheduler.lstMailboxes.Items.Add(xsetM.MailboxName)
             End If
         Next
 
         ' Liste der Mailboxen
-        Dim xPollAccount As String = ""
-
         Dim objOutlookSession As New Microsoft.WindowsMobile.PocketOutlook.OutlookSession
 
 
@@ -353,8 +349,7 @@ Public Class SchedHandler
                 If objOutlookAccount.Transport.Contains("POP") Or _
                     objOutlookAccount.Transport.Contains("IMAP") Then
 
-                    xPollAccount = objOutlookAccount.Name
-                    xSettingsScheduler.lstPollMailboxes.Items.Add(xPollAccount)
+                    xSettingsScheduler.lstPollMailboxes.Items.Add(objOutlookAccount.Name)
                 End If
             End If
         Next
@@ -601,14 +596,14 @@ Public Class SchedHandler
     End Sub
 
     Private Sub btnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEdit.Click
-        Call ImapIdleMailboxNew()
+        Call ImapIdleMailboxEdit()
     End Sub
 
     ''' <summary>
-    ''' Edits the selected mailbox despite its name. The display text with the suffix texts removed
-    ''' is the settings key.
+    ''' Edits the selected mailbox. The display text with the suffix texts removed is the settings
+    ''' key.
     ''' </summary>
-    Private Function ImapIdleMailboxNew() As Boolean
+    Private Function ImapIdleMailboxEdit() As Boolean
 
         Dim xmbB As String
         Dim xmb As String
@@ -652,9 +647,9 @@ Public Class SchedHandler
         xmb = Replace(xmb, MailboxIdleDisableTxt, "")
         xmb = Replace(xmb, MailboxPollDisableTxt, "")
 
-        Dim xsetings As New AppSettingsCollection
-        xsetings.SettingsMailbox.Remove(xmb)
-        xsetings.Save()
+        Dim xsettings As New AppSettingsCollection
+        xsettings.SettingsMailbox.Remove(xmb)
+        xsettings.Save()
 
         Me.lstMailboxes.Items.Remove(Me.lstMailboxes.Text)
     End Sub
@@ -960,7 +955,7 @@ closeerror:
     ''' reports accumulate on the same entry. m_Lock guards m_Status because these events arrive
     ''' from the reader thread.
     ''' </summary>
-    Private Sub m_ServerThread_Error(ByVal pMailbox As String, ByVal pInfo As String) Handles m_ClientThread.Error
+    Private Sub m_ClientThread_Error(ByVal pMailbox As String, ByVal pInfo As String) Handles m_ClientThread.Error
         SyncLock m_Lock
             If Not m_Status.ContainsKey(pMailbox) Then
                 m_Status.Add(pMailbox, New StatusInfo())
@@ -969,7 +964,7 @@ closeerror:
         End SyncLock
     End Sub
 
-    Private Sub m_ServerThread_Health(ByVal pMailbox As String, ByVal pInfo As String) Handles m_ClientThread.Health
+    Private Sub m_ClientThread_Health(ByVal pMailbox As String, ByVal pInfo As String) Handles m_ClientThread.Health
         SyncLock m_Lock
             If Not m_Status.ContainsKey(pMailbox) Then
                 m_Status.Add(pMailbox, New StatusInfo())
@@ -982,14 +977,14 @@ closeerror:
     ''' The lock order here is m_Lock, then m_LockWriter inside AddLog. New code that takes both
     ''' needs the same order.
     ''' </summary>
-    Private Sub m_ServerThread_Log(ByVal pInfo As String) Handles m_ClientThread.Log
+    Private Sub m_ClientThread_Log(ByVal pInfo As String) Handles m_ClientThread.Log
         SyncLock m_Lock
             AddLog(pInfo)
 
         End SyncLock
     End Sub
 
-    Private Sub m_ServerThread_PID(ByVal pValue As Integer) Handles m_ClientThread.PID
+    Private Sub m_ClientThread_PID(ByVal pValue As Integer) Handles m_ClientThread.PID
         SyncLock m_Lock
             ' Logged only while no id is known. After SchedServiceStart, Shell has already set
             ' m_Id, so the id reported by a service launched from this form is stored without a
@@ -1019,10 +1014,8 @@ closeerror:
     Private Function SchedLoggerSize() As Boolean
 
         Dim myRect As System.Drawing.Rectangle = System.Windows.Forms.Screen.PrimaryScreen.Bounds
-        Dim wdth As Integer = myRect.Width
-        Dim hght As Integer = myRect.Height
-        Dim wrat As Single = CType(wdth / 240, System.Single)
-        Dim hrat As Single = CType(hght / 320, System.Single)
+        Dim wrat As Single = myRect.Width / 240
+        Dim hrat As Single = myRect.Height / 320
 
         ' The menu's check mark holds the current state, and this code flips it. The click itself
         ' does not toggle it.
@@ -1167,11 +1160,9 @@ closeerror:
         End If
 
         Dim xsettings As New AppSettingsCollection
-        Dim xiTextTMP As String
-        xiTextTMP = lstSchedPlans.Text
         ' Only the disabled-scheduler suffix is stripped to get the key, matching how Load builds
         ' the entries.
-        xsettings.SettingsScheduler.Remove(Replace(xiTextTMP, SchedulerDisableTxt, ""))
+        xsettings.SettingsScheduler.Remove(Replace(lstSchedPlans.Text, SchedulerDisableTxt, ""))
         xsettings.Save()
 
         Me.lstSchedPlans.Items.Remove(Me.lstSchedPlans.Text)

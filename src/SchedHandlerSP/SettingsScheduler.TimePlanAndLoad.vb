@@ -181,7 +181,7 @@ Partial Public Class SettingsScheduler
 
     End Sub
 
-    Private Sub rdExecuteSwitchBluetoothToogle_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchBluetoothToggle.CheckedChanged
+    Private Sub rdExecuteSwitchBluetoothToggle_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdExecuteSwitchBluetoothToggle.CheckedChanged
         If rdExecuteSwitchBluetoothToggle.Checked Then
             rdExecuteSwitchBluetoothOn.Checked = False
             rdExecuteSwitchBluetoothOff.Checked = False
