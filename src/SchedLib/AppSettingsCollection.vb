@@ -111,23 +111,18 @@ Public Class AppSettingsCollection
         m_TraceFileLocationBasic = setting.GetAttribute("TraceFileLocationBasic")
         Dim newStatusPortBasic As String = setting.GetAttribute("StatusPortBasic")
         If Not String.IsNullOrEmpty(newStatusPortBasic) Then m_StatusPortBasic = Integer.Parse(newStatusPortBasic)
-        Dim autoStartServiceText As String = setting.GetAttribute("AutoStartService")
         ' These three attributes are required because Boolean.Parse throws on the empty string a
         ' missing attribute gives. Save always writes them as True or False.
-        m_AutoStartService = Boolean.Parse(autoStartServiceText)
-        Dim autoStartCheckConfigText As String = setting.GetAttribute("AutoStartCheckConfig")
-        m_AutoStartCheckConfig = Boolean.Parse(autoStartCheckConfigText)
-        Dim autoLogUpdateText As String = setting.GetAttribute("AutoLogUpdate")
-        m_AutoLogUpdate = Boolean.Parse(autoLogUpdateText)
+        m_AutoStartService = Boolean.Parse(setting.GetAttribute("AutoStartService"))
+        m_AutoStartCheckConfig = Boolean.Parse(setting.GetAttribute("AutoStartCheckConfig"))
+        m_AutoLogUpdate = Boolean.Parse(setting.GetAttribute("AutoLogUpdate"))
         Dim autoLogUpdateTimerText As String = setting.GetAttribute("AutoLogUpdateTimer")
         If Not String.IsNullOrEmpty(autoLogUpdateTimerText) Then m_AutoLogUpdateTimer = Integer.Parse(autoLogUpdateTimerText)
         ' The top-level attributes are already read. A root with another name keeps them but loads
         ' no entries.
         If Not setting.Name = "Settings" Then Exit Sub
-        Dim rootNodeXMLDocScheduler As XmlElement = DirectCast(doc.FirstChild, XmlElement)
-        Dim rootNodeXMLDocMailbox As XmlElement = DirectCast(doc.FirstChild, XmlElement)
         ' Every child of the root must be an element. A comment node here throws on the cast.
-        For Each rootNodeXMLScheduler As XmlElement In rootNodeXMLDocScheduler.ChildNodes
+        For Each rootNodeXMLScheduler As XmlElement In setting.ChildNodes
             If rootNodeXMLScheduler.Name = "AppSettingsScheduler" Then
                 Dim AppSettingsSchedulerNode As New AppSettingsScheduler()
                 AppSettingsSchedulerNode.Load(rootNodeXMLScheduler)
@@ -135,7 +130,7 @@ Public Class AppSettingsCollection
                 m_AppSettingsScheduler.Add(AppSettingsSchedulerNode.SchedulerServiceName, AppSettingsSchedulerNode)
             End If
         Next
-        For Each rootNodeXMLMailbox As XmlElement In rootNodeXMLDocMailbox.ChildNodes
+        For Each rootNodeXMLMailbox As XmlElement In setting.ChildNodes
             If rootNodeXMLMailbox.Name = "AppSettingsMailbox" Then
                 Dim AppSettingsMailboxNode As New AppSettingsMailbox()
                 AppSettingsMailboxNode.Load(rootNodeXMLMailbox)
@@ -152,8 +147,8 @@ Public Class AppSettingsCollection
         ' file, and the next load falls back to defaults.
         If System.IO.File.Exists(fileName) Then System.IO.File.Delete(fileName)
         Dim rootNodeXml As XmlElement
-        Dim m_DocumentXml As New XmlDocument()
-        rootNodeXml = m_DocumentXml.CreateElement("Settings")
+        Dim documentXml As New XmlDocument()
+        rootNodeXml = documentXml.CreateElement("Settings")
         ' An empty string is still written. It loads back as empty, so tracing stays off.
         If Not m_TraceFileLocationBasic Is Nothing Then rootNodeXml.SetAttribute("TraceFileLocationBasic", m_TraceFileLocationBasic)
         If m_StatusPortBasic <> -1 Then rootNodeXml.SetAttribute("StatusPortBasic", m_StatusPortBasic.ToString())
@@ -168,21 +163,21 @@ Public Class AppSettingsCollection
             rootNodeXml.SetAttribute("AutoLogUpdateTimer", "5")
             m_AutoLogUpdateTimer = 5
         End If
-        m_DocumentXml.AppendChild(rootNodeXml)
+        documentXml.AppendChild(rootNodeXml)
 
         For Each appSetScheduler As AppSettingsScheduler In m_AppSettingsScheduler.Values
-            Dim innerNodeXml As XmlElement = m_DocumentXml.CreateElement("AppSettingsScheduler")
+            Dim innerNodeXml As XmlElement = documentXml.CreateElement("AppSettingsScheduler")
             appSetScheduler.Save(innerNodeXml)
             rootNodeXml.AppendChild(innerNodeXml)
         Next
-        m_DocumentXml.AppendChild(rootNodeXml)
+        documentXml.AppendChild(rootNodeXml)
 
         For Each appSetMailbox As AppSettingsMailbox In m_AppSettingsMailbox.Values
-            Dim innerNodeXml As XmlElement = m_DocumentXml.CreateElement("AppSettingsMailbox")
+            Dim innerNodeXml As XmlElement = documentXml.CreateElement("AppSettingsMailbox")
             appSetMailbox.Save(innerNodeXml)
             rootNodeXml.AppendChild(innerNodeXml)
         Next
-        m_DocumentXml.Save(fileName)
+        documentXml.Save(fileName)
     End Sub
 #End Region
 End Class
