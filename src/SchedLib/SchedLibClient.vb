@@ -40,7 +40,7 @@ Public Class SchedLibClient
 
     Private m_EXISTS As Long
     Private m_UIDNEXT As Long
-    Private m_LooksLikeNewEailArraived As Boolean
+    Private m_LooksLikeNewEmailArraived As Boolean
 
     <DllImport("NetLib", EntryPoint:="sslsocketclose")> _
     Public Shared Function sslsocketclose(ByVal pSocket As Integer, ByRef pError As Integer) As Integer
