@@ -174,4 +174,33 @@ Public Class ServiceTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub ServiceGoesOnWhenTwoWorkersReachTheirBoxesAtOnce()
+        Dim xSettings As New AppSettingsCollection
+        xSettings.SettingsScheduler.Clear()
+        xSettings.TraceFileLocationBasic = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "two-boxes.txt")
+        xSettings.StatusPortBasic = 4716
+        For Each xName As String In {"Wheel", "Beat"}
+            Dim xProfile As AppSettingsScheduler = NewProfile(xName)
+            xProfile.ScanWheelTimeActive = xName = "Wheel"
+            xProfile.ScanWheelTime = 3
+            xProfile.ScanPowerHeartbeatActive = xName = "Beat"
+            xProfile.ScanPowerHeartbeat = 30
+            xProfile.ExecuteCmdActive = True
+            xProfile.ExecuteCmd = "/usr/bin/touch"
+            xSettings.SettingsScheduler.Add(xName, xProfile)
+        Next
+        xSettings.Save()
+        Using xBox As New BoxDismisser("Please donate !!")
+            Dim xService As Process = Process.Start("mono", IO.Path.Combine(NativeFuncs.GetApplicationDirectory, Win32.ServicePrg))
+            Try
+                ' Both workers end at their dated boxes, answered one after the other.
+                Assert.True(WaitFor(Function() xBox.Dismissed = 2, 30))
+                Assert.False(xService.WaitForExit(2000))
+            Finally
+                If Not xService.HasExited Then xService.Kill()
+            End Try
+        End Using
+    End Sub
+
 End Class
