@@ -945,6 +945,8 @@ closeerror:
         xsettings.Save()
     End Sub
     Private Sub nudPort_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' While the box holds no number (emptied to type another), the stored port stays.
+        If Not IsNumeric(nudPort.Text) Then Exit Sub
         Dim xsettings As New AppSettingsCollection
         xsettings.StatusPortBasic = CInt(nudPort.Text)
         xsettings.Save()

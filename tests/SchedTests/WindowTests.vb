@@ -323,8 +323,13 @@ Public Class WindowTests
 
             OnUI(xWindow, Sub()
                               xWindow.tbLogToFileName.Text = "/tmp/sched-trace.txt"
-                              xWindow.nudPort.Text = "4713"
+                              xWindow.nudPort.Text = "4712"
+                              ' Emptied to type another port, as Backspace on the selected port empties it.
+                              xWindow.nudPort.Text = ""
                           End Sub)
+            Assert.Equal(4712, New AppSettingsCollection().StatusPortBasic)
+            OnUI(xWindow, Sub() xWindow.nudPort.Text = "4713")
+            Assert.False(xWindow.IsDisposed)
             Assert.Equal(4713, New AppSettingsCollection().StatusPortBasic)
             OnUI(xWindow, Sub() xWindow.miExit.PerformClick())
             Assert.True(xWindow.IsDisposed)
